@@ -1,3 +1,13 @@
+''' <summary>
+''' Kind of display driven by the outputs (cbxDisplay index).
+''' </summary>
+Public Enum TipoDisplay As Byte
+    DOPPIO_TITOLO = 0
+    CONTEGGIO = 1
+    DIS = 2
+    DISPLAY_STILE_COIN_MANAGER = 3
+End Enum
+
 Public Class AreaParam
 
    '*****************************
@@ -45,7 +55,7 @@ Public Class AreaParam
    Public Property AttivaOutsWarn As Boolean
    Public Property AttivaEventiErr As Boolean
    Public Property SelPulse As Boolean
-   Public Property Display As Byte
+   Public Property Display As TipoDisplay
    Public Property DisplayData As Byte
    Public Property DisplayDecimali As Byte
    Public Property DisplayMoltipl As Integer

@@ -8,6 +8,16 @@ Public Class CDbGettoniera
     Public Const SORTER_PATH_DEFAULT As Integer = 1
 
     ''' <summary>
+    ''' ActivateType of an IO record: what the output does.
+    ''' </summary>
+    Public Enum VALORI_IO_ACTIVATE
+        ACTIVATE_VALUE_0_NO_FUNCTION = 0
+        ACTIVATE_VALUE_1_SORTER = 1
+        ACTIVATE_VALUE_2_COIN_CHANGE = 2
+        ACTIVATE_VALUE_7_WARNING_ALARM = 7
+    End Enum
+
+    ''' <summary>
     ''' Low nibble holds flags (bit 0 not programmed, bit 1 false coin, bit 2 read by
     ''' is_canale_disabilitato_dipsw, bit 3 by is_canale_disabilitato_cctalk); high nibble holds
     ''' coin position minus 1.

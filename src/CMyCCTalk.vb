@@ -89,6 +89,8 @@ Public Class CMyCCTalk
         ERRORE = 15
         ERRORE_BUSY = 16
         ERRORE_IN_MONITOR = 17
+        ERRORE_SCRITTURA_FLASH = 18
+        ERRORE_ECCEZIONE = 19
     End Enum
     Dim flag_en_broadcast_con_risposte_multiple As Boolean
     Public objSerialPort As SerialPort

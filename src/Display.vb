@@ -75,7 +75,7 @@ Public Class Display
     End Sub
 
     Public Sub WriteLanguages()
-        CcTalk.Open(True, True)
+        CcTalkCommand.CcTalk.Open(True, True)
 
         ' Erases everything first. Languages are then written by list position from 1, so gaps
         ' left by removals close up, and language 0 is never written.
@@ -93,7 +93,7 @@ Public Class Display
         H001_ResetDevice(100)
         Me.Device.AbilitaComandiFabbrica()
 
-        CcTalk.Close()
+        CcTalkCommand.CcTalk.Close()
 
     End Sub
 
@@ -101,7 +101,7 @@ Public Class Display
     ''' CurrentIndex changes only after the select and flash commit calls return.
     ''' </summary>
     Public Sub SelectLanguage()
-        CcTalk.Open(True, True)
+        CcTalkCommand.CcTalk.Open(True, True)
 
         FFD002_SelectDisplaylanguage(CurrentLanguage.Index)
         FF03_CommitFlash()
@@ -110,7 +110,7 @@ Public Class Display
         H001_ResetDevice(100)
         Me.Device.AbilitaComandiFabbrica()
 
-        CcTalk.Close()
+        CcTalkCommand.CcTalk.Close()
 
     End Sub
 End Class

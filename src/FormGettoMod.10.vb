@@ -151,6 +151,8 @@ Partial Public Class FormGettoMod
         BACKUP_LEGGI_FILE
         RESTORE_FACTORY_DATA
         DISPLAY_SELECT
+        AGGIORNAMENTO_FW = UPGRADE_FW
+        UPGRATE_SORTER = UPGRADE_SEPARAT
     End Enum
 
 

@@ -1,9 +1,6 @@
 Partial Public Class FormGettoMod
     Inherits System.Windows.Forms.Form
 
-    Property Errore As Integer
-    Property Messaggio As String
-    Property Gettoniera As Gettoniera
 
     ''' <summary>
     ''' Returns the caption of the button for the given action in the user's language, so messages

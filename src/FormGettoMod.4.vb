@@ -8,10 +8,6 @@ Partial Public Class FormGettoMod
 
 
 
-    ''' <summary>
-    ''' Gettoniera attualmente collegata alla macchina.
-    ''' </summary>
-    Public Property Gettoniera As Gettoniera
 
 
 

@@ -17,7 +17,6 @@ Partial Public Class FormGettoMod
 
 #Region "Variabili Globali"
 
-    Public Property Gettoniera As Gettoniera
 
 #End Region
 
@@ -34,6 +33,23 @@ Partial Public Class FormGettoMod
     '*************************************************************************************************************************************
     '*** F U N Z I O N I  -  S U B R O U T I N E S  P R I V A T E
     '*************************************************************************************************************************************
+
+    ''' <summary>
+    ''' True when c has one of the listed types and another IO before it has one too, so that each
+    ''' conflicting pair is reported once and no IO conflicts with itself.
+    ''' </summary>
+    Private Function CheckIsNotWithAny(c As PulseIO, list As Byte()) As Boolean
+        Dim ios As PulseIO() = Gettoniera.AreaP.InOutPulse
+        Return BuffersMatch(c.ActivateType, list) AndAlso
+            ios.Take(Array.IndexOf(ios, c)).Any(Function(x) BuffersMatch(x.ActivateType, list))
+    End Function
+
+    ''' <summary>
+    ''' True when activateType is one of the listed types.
+    ''' </summary>
+    Private Function BuffersMatch(activateType As Integer, list As Byte()) As Boolean
+        Return list.Any(Function(b) b = activateType)
+    End Function
 
     Private Function ControlloVariabili() As Boolean
 
@@ -697,8 +713,6 @@ Partial Public Class FormGettoMod
     '*** P R O P R I E T A
     '*************************************************************************************************************************************
 
-    Public Property Errore As Integer
-    Public Property Messaggio As String
 
 #End Region
 

@@ -578,7 +578,7 @@ Partial Public Class FormGettoMod
                 ioVars(iHex) = CByte("&H" & hexString.Substring(iHex * 2, 2))
             Next
             'questo è nella gettoniera
-            Gettoniera.AreaP.InOutPulse(iOut).LeggiVariabili(ioVars)
+            Gettoniera.AreaP.InOutPulse(iOut).LeggiVariabili(ioVars, Gettoniera.ARM)
 
             'questo lo devo aggiornare anche sulla maschera
             Dim ctrl As PulseIOControl = DirectCast(tblPulseIO.GetControlFromPosition(0, iOut), PulseIOControl)

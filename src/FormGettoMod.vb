@@ -109,6 +109,10 @@ Partial Public Class FormGettoMod
     ''' </summary>
     Private stato_automa As STATI_AUTOMA
     ''' <summary>
+    ''' Stato al passo precedente dell'automa, per registrare solo i cambi di stato
+    ''' </summary>
+    Private vecchio_stato_automa As STATI_AUTOMA
+    ''' <summary>
     ''' Azione richiesta al thread che gestisce il processo in questione di tipo AZIONI
     ''' </summary>
     Private azione_richiesta As AZIONI

@@ -45,7 +45,7 @@ Partial Class FormTestMonete
         Me.IDDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.SorterDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.EventoBindingSource = New System.Windows.Forms.BindingSource(Me.components)
-        Me.Led1 = New SolvoTor.Led()
+        Me.Led1 = New SolvoTor.UserControlLed()
         Me.ToolStrip1.SuspendLayout()
         Me.grpChannels.SuspendLayout()
         Me.grpEvents.SuspendLayout()
@@ -283,7 +283,7 @@ Partial Class FormTestMonete
     Friend WithEvents EventoBindingSource As BindingSource
     Friend WithEvents pnlMain As TableLayoutPanel
     Friend WithEvents grpChannels As GroupBox
-    Friend WithEvents Led1 As Led
+    Friend WithEvents Led1 As UserControlLed
     Friend WithEvents Timer1 As Timer
     Friend WithEvents grpEvents As GroupBox
     Friend WithEvents dgvMain As DataGridView

@@ -112,6 +112,17 @@ Public Class Licenza
 End Class
 
 
+''' <summary>
+''' Decrypts the sorter firmware (.u20, Base64 text) with the same algorithm as Licenza.
+''' </summary>
+Public Class Cripto
+    Inherits Licenza
+
+    Public Sub New(ByVal key As String)
+        MyBase.New(key)
+    End Sub
+End Class
+
 Public Class Mask
     Public Sub New()
         Bits = New List(Of Boolean)(8)

@@ -2,7 +2,7 @@ Module ModuleCodiciErrore
 
     ''' <summary>
     ''' Members without a value take the previous one plus 1: OK to ERR_SERIALE are 0 to 4, 5 is
-    ''' unused, ERR_COMUNICAZIONE to ERR_FILE are 6 to 12. Inserting a member inside a run shifts
+    ''' ERR_OPEN_PORT, ERR_COMUNICAZIONE to ERR_FILE are 6 to 12. Inserting a member inside a run shifts
     ''' every later number in it.
     ''' </summary>
     Public Enum CODICI_RESULT_COLLAUDO
@@ -19,6 +19,14 @@ Module ModuleCodiciErrore
         ERR_CRC
         ERR_COMPATIBILITA_DISPOSITIVO
         ERR_FILE
+        COD_ERR_COLL_NO_ERROR = OK
+        ERR_OPEN_PORT = 5
+        ERR_DEVICE_NON_RISPONDE = 13
+        ERR_GETTONIERA_NON_SERIALIZATA = 14
+        ERR_NO_COMUNICAZIONE = 15
+        ERR_COMANDO_FALLITO = 16
+        GETTONIERA_NON_PROGRAMMATA = 17
+        ERR_AZIONE_DA_DEFINIRE = 18
         ERR_COMUN_RISPOSTA_NON_VALIDA = 26
         ERR_COMUN_NACK = 27
         ERR_COMUNICAZIONE_SPI = 28
@@ -28,6 +36,7 @@ Module ModuleCodiciErrore
         ERR_MICRO_NON_SERIALIZZATO = 32
         ERR_DISPOSITIVO_NON_CALIBRATO = 33
         ERR_DISPOSITIVO_NON_TROVATO = 34
+        ERR_GETTONIERA_NON_TROVATA = ERR_DISPOSITIVO_NON_TROVATO
         ERR_FILE_NON_VALIDO = 35
         ERR_DIPSWITCH = 103
         ''' <summary>

@@ -7,6 +7,9 @@ Public Enum Modalita
 
     Pulse
 
+    ' Pulse mode chosen by the DIP switch: the UI treats it as Pulse.
+    CCTalk_Seriale_PULSE = Pulse
+
 End Enum
 
 Public Enum Tipo
@@ -14,6 +17,7 @@ Public Enum Tipo
     CCTalk_Italy
     CCTalk
     CCTalk_Impulsi
+    Undefined
 
 End Enum
 

@@ -851,10 +851,10 @@ Module ModuleLanguage
             Case FRASI.COM_SET_DA_ELENCO
                 Traduci_ENG = "Serial port: set manually"
 
-            Case FRASI.ERRORE_IMPOSSIBILE_ESEGUIRE_APPLICAZIONE
+            Case FRASI.ERRORE_FILE_CONFIG
                 Traduci_ENG = "Configuration file not valid!"
 
-            Case FRASI.ERRORE_FILE_CONFIG
+            Case FRASI.ERRORE_IMPOSSIBILE_ESEGUIRE_APPLICAZIONE
                 Traduci_ENG = "Unable to run the application! "
 
             Case FRASI.AGGIORNAMENTO_FW
@@ -1364,10 +1364,10 @@ Module ModuleLanguage
             Case FRASI.COM_SET_DA_ELENCO
                 Traduci_POL = "Port COM: ustaw ręcznie"
 
-            Case FRASI.ERRORE_IMPOSSIBILE_ESEGUIRE_APPLICAZIONE
+            Case FRASI.ERRORE_FILE_CONFIG
                 Traduci_POL = "Plik konfiguracyjny jest nieprawidłowy!"
 
-            Case FRASI.ERRORE_FILE_CONFIG
+            Case FRASI.ERRORE_IMPOSSIBILE_ESEGUIRE_APPLICAZIONE
                 Traduci_POL = "Nie można uruchomić aplikacji!"
 
             Case FRASI.AGGIORNAMENTO_FW
@@ -1876,7 +1876,7 @@ Module ModuleLanguage
 
             ' Trimming comes after the fallback, so it applies to text from either table. It also
             ' strips the trailing space stored in some entries, such as the ENG texts of
-            ' ERRORE_FILE_CONFIG and OPT_CFG2_DIPSW_0.
+            ' ERRORE_IMPOSSIBILE_ESEGUIRE_APPLICAZIONE and OPT_CFG2_DIPSW_0.
             frase_tradotta = frase_tradotta.Trim
 
 

@@ -167,6 +167,14 @@ Public Class PulseIO
     End Function
 End Class
 
+''' <summary>
+''' ActivateType values (io_tipi) of the outputs the bonus table works with: Timer and Credit.
+''' </summary>
+Public Enum PulseIO_AT
+    STATCL_FORCE_CLEAR = 3
+    SHOW_CREDIT_BONUS_PULSE = 5
+End Enum
+
 Public Class IOTipo
     Public Property ID As String
     Public Property Tipo As String

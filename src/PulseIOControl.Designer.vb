@@ -42,8 +42,8 @@ Partial Class PulseIOControl
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.lblHex2 = New System.Windows.Forms.Label()
         Me.lblHex1 = New System.Windows.Forms.Label()
-        Me.Mask2 = New SolvoTor.MaskControl()
-        Me.Mask1 = New SolvoTor.MaskControl()
+        Me.Mask2 = New SolvoTor.UserControlCheckBoxByte()
+        Me.Mask1 = New SolvoTor.UserControlCheckBoxByte()
         Me.PulseIOBindingSource = New System.Windows.Forms.BindingSource(Me.components)
         Me.TableLayoutPanel1.SuspendLayout()
         CType(Me.numTimeOn, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -221,8 +221,8 @@ Partial Class PulseIOControl
     Friend WithEvents lblTimeOn As System.Windows.Forms.Label
     Friend WithEvents lblValore As System.Windows.Forms.Label
     Friend WithEvents pnlMask As System.Windows.Forms.Panel
-    Friend WithEvents Mask2 As SolvoTor.MaskControl
-    Friend WithEvents Mask1 As SolvoTor.MaskControl
+    Friend WithEvents Mask2 As SolvoTor.UserControlCheckBoxByte
+    Friend WithEvents Mask1 As SolvoTor.UserControlCheckBoxByte
     Friend WithEvents pnlHeaderMask As System.Windows.Forms.Panel
     Friend WithEvents lblMask As System.Windows.Forms.Label
     Friend WithEvents chkPolarita As System.Windows.Forms.CheckBox

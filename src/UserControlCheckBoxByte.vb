@@ -10,7 +10,43 @@ Public Class UserControlCheckBoxByte
     Public objLabel(NUMERO_DI_CHECKBOX - 1) As System.Windows.Forms.Label
     Public objCheckBox(NUMERO_DI_CHECKBOX - 1) As System.Windows.Forms.CheckBox
 
+    Private _valore As Integer
+    Private _ultimo_bit As Integer = NUMERO_DI_CHECKBOX
+
+    ''' <summary>
+    ''' Raised when a box is ticked, so a data binding on Valore sees the new byte.
+    ''' </summary>
+    Public Event ValoreChanged As EventHandler
+
+    ''' <summary>
+    ''' The byte shown; it is kept until Load has built the boxes.
+    ''' </summary>
+    Public Property Valore As Integer
+        Get
+            Return _valore
+        End Get
+        Set(value As Integer)
+            _valore = value
+            If objCheckBox(0) IsNot Nothing Then ScriviByte(CByte(value And &HFF))
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Numbers the boxes from ultimo_bit (bit 7) down to ultimo_bit - 7 (bit 0), e.g. 16 for
+    ''' channels 9-16.
+    ''' </summary>
+    Public Sub ImpostaValori(ByVal ultimo_bit As Integer)
+        _ultimo_bit = ultimo_bit
+        If objLabel(0) Is Nothing Then Return
+        For i As Integer = 0 To NUMERO_DI_CHECKBOX - 1
+            ScriviBitLabel(i, CStr(ultimo_bit - NUMERO_DI_CHECKBOX + 1 + i))
+        Next
+    End Sub
+
     Private Sub MyCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If LeggiByte() = _valore Then Return
+        _valore = LeggiByte()
+        RaiseEvent ValoreChanged(Me, EventArgs.Empty)
     End Sub
 
     Private Sub UserControlCheckBoxByte_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -45,6 +81,8 @@ Public Class UserControlCheckBoxByte
             AddHandler objCheckBox(i).CheckedChanged, AddressOf MyCheckBox_CheckedChanged
 
         Next
+        ImpostaValori(_ultimo_bit)
+        Valore = _valore
     End Sub
 
 

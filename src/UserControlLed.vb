@@ -26,6 +26,23 @@ Public Class UserControlLed
         stato_led = stato_desiderato
     End Sub
 
+    ''' <summary>
+    ''' Starts the running light shown while the device is polled.
+    ''' </summary>
+    Public Sub Avvia()
+        SetLed(LED_STATUS.ROTATE)
+    End Sub
+
+    ''' <summary>
+    ''' Shows an event: yellow for one redraw step, then the running light again.
+    ''' </summary>
+    Public Sub Lampeggia()
+        SetLed(LED_STATUS.ON_YELLOW)
+        lampeggio = True
+    End Sub
+
+    Private lampeggio As Boolean
+
     ' Gestisce l'aspetto del Led in base agli stati richiesti.
     Private Sub GestisciLed()
         On Error Resume Next
@@ -68,6 +85,8 @@ Public Class UserControlLed
                     Me.Visible = False
 
             End Select
+
+            If lampeggio And stato_led = LED_STATUS.ON_YELLOW Then lampeggio = False : stato_led = LED_STATUS.ROTATE
 
             indice_ciclico += 1
             If indice_ciclico > 4 Then indice_ciclico = 1

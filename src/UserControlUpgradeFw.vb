@@ -39,6 +39,7 @@ Public Class UserControlUpgradeFw
         SEPARATORE = 4
         LIBRA = 5
         GETTONIERA = 6
+        SEPARATORE_BRATEVIA = SEPARATORE
     End Enum
 
     Private Enum CHI_AGGIORNARE

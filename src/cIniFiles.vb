@@ -1,10 +1,11 @@
 ''' <summary>
 ''' INI access through the ANSI profile API; the file path is fixed at construction.
 ''' </summary>
-Public Class cIniFiles
+Partial Public Class cIniFiles
 
     Private strFilename As String
 
+#If WINDOWS Then
     Private Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" _
 (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, _
 ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
@@ -23,6 +24,7 @@ nDefault As Integer, ByVal lpFileName As String) As Integer
     ''' </summary>
     Private Declare Function FlushPrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" _
 (ByVal lpApplicationName As Integer, ByVal lpKeyName As Integer, ByVal lpString As Integer, ByVal lpFileName As String) As Integer
+#End If
 
     Public ReadOnly Property FileName() As String    ' read-only property
         Get

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class FormGettoModTestMonete
+Partial Class FormGettoModTestHw
     Inherits System.Windows.Forms.Form
 
     'Form esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
@@ -72,7 +72,7 @@ Partial Class FormGettoModTestMonete
         Me.ListBox1.Size = New System.Drawing.Size(622, 346)
         Me.ListBox1.TabIndex = 6
         '
-        'FormGettoModTestMonete
+        'FormGettoModTestHw
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -80,7 +80,7 @@ Partial Class FormGettoModTestMonete
         Me.Controls.Add(Me.ListBox1)
         Me.Controls.Add(Me.GroupBoxButton)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
-        Me.Name = "FormGettoModTestMonete"
+        Me.Name = "FormGettoModTestHw"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "TEST MONETE"
         Me.GroupBoxButton.ResumeLayout(False)

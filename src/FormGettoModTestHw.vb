@@ -1,6 +1,6 @@
 Imports SolvoTor.ModuleLanguage
 
-Public Class FormGettoModTestMonete
+Public Class FormGettoModTestHw
 
 #Region "Dichiarazione variabili"
     Private objGetto As CGettoniera
@@ -41,6 +41,16 @@ Public Class FormGettoModTestMonete
             codice_ritorno = 3
         End Try
         Return False
+    End Function
+
+    ''' <summary>
+    ''' Hardware test from the main window: the return code of Apri_Form (0 OK, 3 ERRORE) as a
+    ''' result code.
+    ''' </summary>
+    Friend Function Apri_Form(ByVal objMyGetto As CGettoniera, ByVal g As Gettoniera, ByRef cr As ModuleCodiciErrore.CODICI_RESULT_COLLAUDO) As Boolean
+        Dim codice_ritorno As Integer
+        Apri_Form = Apri_Form(objMyGetto, codice_ritorno)
+        cr = CType(codice_ritorno, ModuleCodiciErrore.CODICI_RESULT_COLLAUDO)
     End Function
 #End Region
 
