@@ -2457,7 +2457,6 @@ Public Class CMyCCTalk
                 .RtsEnable = flagRtsEnable
                 .WriteTimeout = 50
                 .ReadTimeout = DEFAULT_RX_TIMEOUT_MS
-                .ReceivedBytesThreshold = 1
                 .Parity = Parity.None
                 .DataBits = 8
                 .StopBits = StopBits.One
@@ -2538,7 +2537,7 @@ Public Class CMyCCTalk
 
             cronoTmp.Timeout(5000)
             While (cronoTmp.TimeoutExpired = False And ret = False)
-                Dim arrPorts() As String = SerialPort.GetPortNames
+                Dim arrPorts() As String = ElencoPorteSeriali()
                 Dim Port As String
                 For Each Port In arrPorts
                     If Port = "COM" & port_number Then

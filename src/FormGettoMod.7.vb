@@ -638,7 +638,7 @@ Partial Public Class FormGettoMod
         Dim objCC As CMyCCTalk = objGetto.objCCTalk
 
         Dim listaPorteCom() As String
-        listaPorteCom = System.IO.Ports.SerialPort.GetPortNames
+        listaPorteCom = ElencoPorteSeriali()
         Dim ultimaPortaRicercata = "COM" & prmConfig.port_number
 
         Dim indexPortaDaCercare As Integer

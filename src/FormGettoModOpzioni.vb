@@ -66,7 +66,7 @@ Public Class FormGettoModOpzioni
             Me.NumericUpDownGiorni.Enabled = False
             Me.NumericUpDownGiorni.Value = 90
         End If
-        Dim names() As String = SerialPort.GetPortNames()
+        Dim names() As String = ElencoPorteSeriali()
         ' The list is sorted as strings, so "COM10" comes before "COM2". Index i follows this
         ' order because the combo is cleared first.
         Array.Sort(names)

@@ -1,5 +1,14 @@
 Module ModuloUtility
 
+    ''' <summary>
+    ''' The serial ports by their COMn names: on Windows those of the system, elsewhere the COMn
+    ''' entries (e.g. links to a tty) of the working folder, where SerialPort opens "COMn".
+    ''' </summary>
+    Public Function ElencoPorteSeriali() As String()
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then Return IO.Ports.SerialPort.GetPortNames
+        Return IO.Directory.GetFileSystemEntries(IO.Directory.GetCurrentDirectory, "COM*").Select(Function(f) IO.Path.GetFileName(f)).Where(Function(n) n.Length > 3 AndAlso n.Substring(3).All(AddressOf Char.IsDigit)).ToArray
+    End Function
+
     Public Function HexConv(ByVal Val As Long, ByVal MyLen As Short, Optional ByVal Inverted As Boolean = False) As String
 
         Dim s As String = Hex(Val)

@@ -114,7 +114,8 @@ Partial Public Class cIniFiles
                     If lpString Is Nothing Then
                         If i >= 0 Then lines.RemoveAt(i)
                     ElseIf i >= 0 Then
-                        lines(i) = lpKeyName & "=" & lpString
+                        ' The key keeps the spelling it has in the file.
+                        lines(i) = lines(i).Substring(0, lines(i).IndexOf("="c)).Trim & "=" & lpString
                     Else
                         ' After the section's last non-blank line.
                         Dim pos As Integer = after
