@@ -383,8 +383,8 @@ Partial Public Class FormGettoMod
         For i As Integer = 0 To 12
             Dim lbl As New Label() With {.TextAlign = ContentAlignment.MiddleRight, .Text = i + 1}
             Dim txt As New TextBox() With {.ReadOnly = True, .TextAlign = HorizontalAlignment.Center, .Width = 50}
-            tlpOffsets.Controls.Add(lbl)
-            tlpOffsets.Controls.Add(txt)
+            tlpOffsets.Controls.Add(lbl, 0, i)
+            tlpOffsets.Controls.Add(txt, 1, i)
         Next
 
         ' Sixteen coin flags (0 to 15) all start selected, so the first write dialog offers every

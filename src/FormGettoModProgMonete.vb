@@ -138,7 +138,7 @@ Public Class FormGettoModProgMonete
         ' The range controls sit in column 1, rows 0..12. Every GetControlFromPosition(1, i)
         ' lookup depends on this layout.
         For i = 0 To 12
-            tlpRanges.Controls.Add(New RangeControl(i, Gettoniera.ARM))
+            tlpRanges.Controls.Add(New RangeControl(i, Gettoniera.ARM), 1, i)
         Next
 
         _ccgab = New CCTalk_Old(objGetto.objCCTalk)

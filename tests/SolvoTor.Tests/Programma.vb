@@ -1,0 +1,98 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' Test aid: the main window as FormStart opens it, with the coin-acceptor stand-in of stubs/ on
+''' COM3 in a fresh working folder. Buttons are pressed as a user does and the window's own timer
+''' runs the automaton; message boxes are recorded and answered OK.
+''' </summary>
+Public Class Programma
+    Implements IDisposable
+
+    Public Shared ReadOnly Radice As String = TrovaRadice()
+    Public ReadOnly Cartella As String = Path.Combine(Path.GetTempPath(), "solvotor_" & Guid.NewGuid.ToString("N"))
+    Public ReadOnly Messaggi As New List(Of String)
+    Public ReadOnly Form As FormGettoMod
+    Private ReadOnly chiudiMessaggi As New Timer With {.Interval = 200}
+
+    Public Sub New(Optional ByVal profilo As String = "arm", Optional ByVal opzioni As String = "")
+        Directory.CreateDirectory(Cartella)
+        Directory.SetCurrentDirectory(Cartella)
+        Bash("start '" & Cartella & "' COM3 " & profilo & " " & opzioni)
+        FILE_CONFIG = Path.Combine(Cartella, "Config.ini")
+        Load_Config()
+        prmConfig.flag_enable_auto_start = False
+        prmConfig.flagEnRicercaAuto = True
+        prmConfig.flag_enable_auto_backup = True
+        AddHandler chiudiMessaggi.Tick, AddressOf ChiudiMessaggiAperti
+        chiudiMessaggi.Start()
+        Form = New FormGettoMod
+        Form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function TrovaRadice() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(d, "stubs"))
+            d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Return d
+    End Function
+
+    Private Sub Bash(ByVal argomenti As String)
+        Dim p = Process.Start(New ProcessStartInfo("bash", "'" & Path.Combine(Radice, "stubs", "device.sh") & "' " & argomenti) With {.UseShellExecute = False})
+        p.WaitForExit()
+        If p.ExitCode <> 0 Then Throw New InvalidOperationException("device.sh " & argomenti)
+    End Sub
+
+    ''' <summary>
+    ''' A coin inserted on channel n of the stand-in.
+    ''' </summary>
+    Public Sub InserisciMoneta(ByVal canale As Integer)
+        File.AppendAllText(Path.Combine(Cartella, "COM3.in"), "coin " & canale & vbLf)
+    End Sub
+
+    Private Sub ChiudiMessaggiAperti(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name <> "MessageBoxForm" Then Continue For
+            Dim testo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Messaggi.Add(If(testo Is Nothing, f.Text, CStr(testo.GetValue(f))))
+            f.DialogResult = DialogResult.OK
+            f.Close()
+        Next
+    End Sub
+
+    Public Function Campo(ByVal nome As String) As Object
+        Return GetType(FormGettoMod).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+    End Function
+
+    ''' <summary>
+    ''' Presses the button and lets the automaton run until it is back in IDLE; returns the
+    ''' status line.
+    ''' </summary>
+    Public Function Premi(ByVal bottone As Button, Optional ByVal secondi As Integer = 60) As String
+        bottone.Visible = True
+        bottone.Enabled = True
+        bottone.PerformClick()
+        Return Attendi(secondi)
+    End Function
+
+    Public Function Attendi(Optional ByVal secondi As Integer = 60) As String
+        Dim fine = Date.Now.AddSeconds(secondi)
+        Dim partito = False
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+            Dim idle = CInt(Campo("stato_automa")) = 0 AndAlso Not CBool(Campo("flag_req_start"))
+            If Not idle Then partito = True
+            If partito AndAlso idle Then Exit Do
+        Loop While Date.Now < fine
+        Return Form.ToolStripStatusLabelAutoma.Text
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        chiudiMessaggi.Dispose()
+        Form.Dispose()
+        Bash("stop '" & Cartella & "' COM3")
+    End Sub
+End Class
