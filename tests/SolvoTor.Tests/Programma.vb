@@ -21,6 +21,9 @@ Public Class Programma
         Bash("start '" & Cartella & "' COM3 " & profilo & " " & opzioni)
         FILE_CONFIG = Path.Combine(Cartella, "Config.ini")
         Load_Config()
+        ' The folders FormStart makes beside the exe.
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, SUB_DIR_BACKUP))
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, SUB_DIR_FILES))
         prmConfig.flag_enable_auto_start = False
         prmConfig.flagEnRicercaAuto = True
         prmConfig.flag_enable_auto_backup = True

@@ -1,9 +1,11 @@
 Imports System.IO
 
+' The tests share the program's globals (prmConfig, Config.ini, the working folder): one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Job 1 (start): Config.ini read with its defaults and written back, through cIniFiles.
 ''' </summary>
-<Collection("Program")>
 Public Class StartTests
 
     Private Shared Function NuovaCartella() As String
