@@ -9,7 +9,7 @@
 #
 # profile: fs (FreeScale AL66), arm (ARM AL66FG with display, default), lp (AL66LP), it (AL66 Italy).
 # Stand-in options: -v (log every request/reply), -a N, -s SERIAL, --no-sorter, --fixed-password,
-# --state FILE.
+# --pulse (DIP switch in pulse mode), --state FILE.
 # start leaves in <folder>:
 #   COMn          the program's end of the link
 #   COMn.dev      the stand-in's end
@@ -78,5 +78,5 @@ case "${1:-}" in
     build) build ;;
     start) shift; [[ $# -ge 1 ]] || { echo "usage: $0 start <folder> [COMn] [profile] [options]" >&2; exit 2; }; start "$@" ;;
     stop)  shift; [[ $# -ge 1 ]] || { echo "usage: $0 stop <folder> [COMn]" >&2; exit 2; }; stop "$(cd "$1" && pwd)" "${2:-COM3}" ;;
-    *) sed -n '2,21p' "$0" >&2; exit 2 ;;
+    *) sed -n '2,19p' "$0" >&2; exit 2 ;;
 esac

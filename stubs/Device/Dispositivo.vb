@@ -9,6 +9,8 @@ Public Class Dispositivo
     Public ConSorter As Boolean = True
     Public AccettaPasswordFissa As Boolean = False
     Public FileStato As String
+    ' DIP switches (ED): dip2 bit 0 set = ccTalk mode, clear = pulse mode
+    Public Dip As Byte() = {0, 1}
 
     ' The host's factory password bytes (Gettoniera.password): all zero in the program's code.
     Private ReadOnly Password As Byte() = {0, 0, 0, 0, 0, 0}
@@ -149,7 +151,7 @@ Public Class Dispositivo
             Case &HF1 : Return Testo(P.Software)
             Case &HC0 : Return Testo("STD")       ' build code
             Case 4 : Return Dati(1, 4, 6)         ' comms revision
-            Case &HED : Return Dati(0, 1)         ' DIP switches: dip2 bit0 set = ccTalk mode
+            Case &HED : Return Dati(Dip(0), Dip(1))
             Case &HE8 : Return Dati(0)            ' self test: no fault
             Case &HE6 : Return Dati(Inibizioni(0), Inibizioni(1))
             Case &HE7
