@@ -106,7 +106,9 @@ Partial Public Class FormGettoMod
         End If
 
         ' Tabs are removed and re-added on every call, so the order of the Add calls below is the
-        ' tab order. tabInfo is always index 0.
+        ' tab order. tabInfo is always index 0. Index 0 is selected first: under Mono, clearing
+        ' with focus inside a later selected page reads a tab index that is already gone.
+        TabControl1.SelectedIndex = 0
         TabControl1.TabPages.Clear()
         TabControl1.TabPages.Add(tabInfo)
         AbilitaToolStripMenuItem.Visible = False
