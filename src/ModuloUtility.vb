@@ -1051,10 +1051,9 @@ Module ModuloUtility
         Dim aa As Integer = CType(1980 + ((fattime >> 25) And &H7F), Int32) '25-31
         Dim d As DateTime
 
-        ' The text is built day/month/year and parsed with the current culture, so the result
-        ' relies on a culture that reads that order. Fields that form no valid date, such as day 0
-        ' from a fattime of 0, make the parse fail, and the default DateTime is returned.
-        d = Convert.ToDateTime(String.Format("{0}/{1}/{2} {3}:{4}:{5}", gg, mo, aa, hh, mm, ss))
+        ' Fields that form no valid date, such as day 0 from a fattime of 0, make the constructor
+        ' fail, and the default DateTime is returned.
+        d = New DateTime(aa, mo, gg, hh, mm, ss)
 
         Return d
 
