@@ -605,7 +605,9 @@ Public Class Dispositivo
         If (s And 255) <> 255 Then Return Asc("3")
         Dim tipo = t2 - Asc("0")
         Select Case tipo
-            Case 0
+            Case 0                                           ' header: the product the file is for, else '1' (no match)
+                Dim prodotto = Text.Encoding.ASCII.GetString(corpo.ToArray(), 3, corpo.Count - 4)
+                If prodotto <> P.CodiceProdotto Then Return Asc("1")
                 NuovaImmagine.Clear() : AppValida = False
             Case 1, 2, 3
                 If AppValida Then NuovaImmagine.Clear() : AppValida = False
