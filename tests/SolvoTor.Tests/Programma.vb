@@ -55,6 +55,22 @@ Public Class Programma
         File.AppendAllText(Path.Combine(Cartella, "COM3.in"), "coin " & canale & vbLf)
     End Sub
 
+    ''' <summary>
+    ''' The stand-in's state as it reports it ("dump" on its input).
+    ''' </summary>
+    Public Function StatoDispositivo() As String
+        Dim registro = Path.Combine(Cartella, "COM3.log")
+        Dim prima = File.ReadAllText(registro).Length
+        File.AppendAllText(Path.Combine(Cartella, "COM3.in"), "dump" & vbLf)
+        Dim fine = Date.Now.AddSeconds(5)
+        Do
+            Threading.Thread.Sleep(100)
+            Dim testo = File.ReadAllText(registro)
+            If testo.IndexOf("sorter ", prima) >= 0 Then Return testo.Substring(prima)
+        Loop While Date.Now < fine
+        Throw New TimeoutException("no dump from the stand-in")
+    End Function
+
     Private Sub ChiudiMessaggiAperti(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name <> "MessageBoxForm" Then Continue For
