@@ -440,6 +440,7 @@ Partial Public Class FormGettoMod
                     If Not (Me.Gettoniera.AreaP.Monete.Any(Function(m As Moneta) m.Abilitata)) Then
                         log.Err("Programmazione Monete - canali programmati=" & CStr(0))
                         Errore = CODICI_RESULT_COLLAUDO.GETTONIERA_NON_PROGRAMMATA
+                        Me.stato_automa = STATI_AUTOMA.FINE_ERRORE
                         Exit Sub
                     End If
                     If Not Me.Gettoniera.Modificata Then
@@ -669,7 +670,7 @@ Partial Public Class FormGettoMod
                     Catch ex As Exception
                         Me.stato_automa = STATI_AUTOMA.FINE_ERRORE
                     Finally
-                        f.Dispose()
+                        If f IsNot Nothing Then f.Dispose()
 
                     End Try
 

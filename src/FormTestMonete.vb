@@ -51,8 +51,12 @@ Public Class FormTestMonete
             Set(value As Integer)
                 _conta = value
                 NotifyPropertyChanged("Contatore")
+                RaiseEvent ContatoreChanged(Me, EventArgs.Empty)
             End Set
         End Property
+
+        ' Mono's simple binding follows only <Property>Changed events, not PropertyChanged.
+        Public Event ContatoreChanged As EventHandler
 
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
         Private Sub NotifyPropertyChanged(ByVal info As String)

@@ -36,9 +36,9 @@ Public Class RangeControl
         numValore.Maximum = _limMax
 
         ' OnPropertyChanged writes every box change straight back to the property.
-        Me.numMin.DataBindings.Add("value", Me, "Min", False, DataSourceUpdateMode.OnPropertyChanged)
-        Me.numMax.DataBindings.Add("value", Me, "Max", False, DataSourceUpdateMode.OnPropertyChanged)
-        Me.numValore.DataBindings.Add("value", Me, "Valore", False, DataSourceUpdateMode.OnPropertyChanged)
+        Me.numMin.DataBindings.Add("Value", Me, "Min", False, DataSourceUpdateMode.OnPropertyChanged)
+        Me.numMax.DataBindings.Add("Value", Me, "Max", False, DataSourceUpdateMode.OnPropertyChanged)
+        Me.numValore.DataBindings.Add("Value", Me, "Valore", False, DataSourceUpdateMode.OnPropertyChanged)
     End Sub
 
     Public Property Parametro As Parametro
@@ -272,8 +272,18 @@ Public Class RangeControl
       ByVal e As PropertyChangedEventArgs) _
       Implements INotifyPropertyChanged.PropertyChanged
 
+    ' Mono's simple binding follows only <Property>Changed events, not PropertyChanged.
+    Public Event MinChanged As EventHandler
+    Public Event MaxChanged As EventHandler
+    Public Event ValoreChanged As EventHandler
+
     Private Sub NotifyPropertyChanged(ByVal info As String)
         RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(info))
+        Select Case info
+            Case "Min" : RaiseEvent MinChanged(Me, EventArgs.Empty)
+            Case "Max" : RaiseEvent MaxChanged(Me, EventArgs.Empty)
+            Case "Valore" : RaiseEvent ValoreChanged(Me, EventArgs.Empty)
+        End Select
     End Sub
 #End Region
 
