@@ -14,6 +14,8 @@ Public Class Programma
     Public ReadOnly Messaggi As New List(Of String)
     Public ReadOnly Form As FormGettoMod
     Private ReadOnly chiudiMessaggi As New Timer With {.Interval = 200}
+    ''' <summary>The button pressed in message boxes: OK unless a test answers questions Yes or No.</summary>
+    Public Risposta As DialogResult = DialogResult.OK
 
     Public Sub New(Optional ByVal profilo As String = "arm", Optional ByVal opzioni As String = "")
         Directory.CreateDirectory(Cartella)
@@ -60,7 +62,7 @@ Public Class Programma
             If f.GetType.Name <> "MessageBoxForm" Then Continue For
             Dim testo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Messaggi.Add(If(testo Is Nothing, f.Text, CStr(testo.GetValue(f))))
-            f.DialogResult = DialogResult.OK
+            f.DialogResult = Risposta
             f.Close()
         Next
     End Sub
