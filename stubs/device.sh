@@ -9,7 +9,7 @@
 #
 # profile: fs (FreeScale AL66), arm (ARM AL66FG with display, default), lp (AL66LP), it (AL66 Italy).
 # Stand-in options: -v (log every request/reply), -a N, -s SERIAL, --no-sorter, --fixed-password,
-# --pulse (DIP switch in pulse mode), --state FILE.
+# --pulse (DIP switch in pulse mode), --software TEXT (F1 revision, e.g. 'u1.8 A4.1.3'), --state FILE.
 # start leaves in <folder>:
 #   COMn          the program's end of the link
 #   COMn.dev      the stand-in's end

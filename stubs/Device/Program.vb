@@ -3,8 +3,8 @@
 ' of a pseudo-terminal pair (see stubs/device.sh) and answers from its own state.
 '
 ' Usage: mono DeviceStub.exe <device-end path> [-p fs|arm|lp|it] [-a address] [-s serial]
-'                            [--no-sorter] [--fixed-password] [--pulse] [--state file]
-'                            [--input file] [-v]
+'                            [--no-sorter] [--fixed-password] [--pulse] [--software text]
+'                            [--state file] [--input file] [-v]
 ' Standard input, and the file of --input (followed as it grows, like tail -F), take coin
 ' insertions, one per line:
 '   coin N [count [ms]]   a coin of channel N (1-16), count times, ms apart (default 400)
@@ -34,7 +34,7 @@ Module Program
         Dim nomeProfilo = "arm"
         Dim indirizzo = 2, seriale = -1
         Dim conSorter = True, pwdFissa = False, impulsi = False
-        Dim fileStato As String = Nothing, fileComandi As String = Nothing
+        Dim fileStato As String = Nothing, fileComandi As String = Nothing, software As String = Nothing
         Dim i = 0
         While i < args.Length
             Select Case args(i)
@@ -44,6 +44,7 @@ Module Program
                 Case "--no-sorter" : conSorter = False
                 Case "--fixed-password" : pwdFissa = True
                 Case "--pulse" : impulsi = True
+                Case "--software" : i += 1 : software = args(i)
                 Case "--state" : i += 1 : fileStato = args(i)
                 Case "--input" : i += 1 : fileComandi = args(i)
                 Case "-v", "--verbose" : verbose = True
@@ -53,10 +54,11 @@ Module Program
         End While
         Dim prof = Profilo.Crea(nomeProfilo)
         If percorso Is Nothing Or prof Is Nothing Or indirizzo < 2 Or indirizzo > 254 Or indirizzo = 53 Then
-            Console.Error.WriteLine("usage: DeviceStub.exe <pty path> [-p fs|arm|lp|it] [-a address] [-s serial] [--no-sorter] [--fixed-password] [--pulse] [--state file] [--input file] [-v]")
+            Console.Error.WriteLine("usage: DeviceStub.exe <pty path> [-p fs|arm|lp|it] [-a address] [-s serial] [--no-sorter] [--fixed-password] [--pulse] [--software text] [--state file] [--input file] [-v]")
             Return 2
         End If
         If seriale > 1 Then prof.Seriale = seriale
+        If software IsNot Nothing Then prof.Software = software
         disp = New Dispositivo(prof) With {.Indirizzo = indirizzo, .ConSorter = conSorter,
                                           .AccettaPasswordFissa = pwdFissa, .FileStato = fileStato}
         If impulsi Then disp.Dip(1) = 0
