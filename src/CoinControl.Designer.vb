@@ -121,7 +121,7 @@ Partial Class CoinControl
         Me.numValore.Name = "numValore"
         Me.numValore.Size = New System.Drawing.Size(94, 20)
         Me.numValore.TabIndex = 4
-        Me.numValore.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.numValore.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'cbxValuta
         '
