@@ -75,6 +75,8 @@ Partial Public Class FormGettoMod
 
                     ' This runs on every start, ahead of any state that fills info_procedura.
                     Me.Inizializza_Variabili_Info_Procedura()
+                    ' A message left by an earlier run must not be shown with this run's error.
+                    Messaggio = ""
                     SetMsgInCorso()
 
                     Select Case Me.azione_richiesta

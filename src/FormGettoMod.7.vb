@@ -254,6 +254,8 @@ Partial Public Class FormGettoMod
             ' imposto il nome del file
             If IsEmpty(fileName) Then
                 SaveFileDialog1.Title = Traduci(FRASI.BUTTON_SAVE_FILE, OPZIONI_TRADUCI_FRASE.AS_IT_IS)
+                ' Cleared so that a cancelled dialog cannot return the previous choice.
+                SaveFileDialog1.FileName = ""
 
                 ' If the last file no longer exists, InitialDirectory keeps its current value.
                 If Not IsEmpty(sFileNameLast) Then
