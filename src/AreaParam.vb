@@ -429,8 +429,10 @@ Public Class AreaParam
       Next
       'riscrive celle modificate in buffer
       Dim newVar = Me.ScriviVariabili(ModalitaScrittura.File, checks)
-      ' New values are merged into _buffer, so the export reflects the current properties and not
-      ' only what was last read.
+      ' New values are merged into a copy of _buffer, so the export reflects the current properties
+      ' and not only what was last read, while _buffer keeps the device's bytes (the coin ranges
+      ' here carry the offsets, which a later decode of _buffer would add again).
+      Dim _buffer As New Dictionary(Of Integer, Byte)(Me._buffer)
       For Each k In newVar
          _buffer(k.Key) = k.Value
       Next
