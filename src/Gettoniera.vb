@@ -106,8 +106,9 @@ Public Class Gettoniera
     End If
 
     Scheda = _ccgab.FF08_LeggiModelloScheda
+    Software = _ccgab.H241_RequestSoftwareRevision
 
-    ' Must run after Scheda is read, and throws Eccezione 10 for an unknown board.
+    ' Must run after Scheda and Software are read, and throws Eccezione 10 for an unknown board.
     IdentificaScheda()
 
     ' "AG SPD 01" boards get two zero bytes instead of a read. Modalita and DIPSwitchOn index
@@ -115,7 +116,6 @@ Public Class Gettoniera
     DIPSwitches = If(Scheda = "AG SPD 01", New Byte(1) {}, _ccgab.H237_ReadInputLines)
     Seriale = _ccgab.H242_RequestSerialNumber
     CodProdotto = _ccgab.H244_RequestProductCode
-    Software = _ccgab.H241_RequestSoftwareRevision
 
     log.Msg("Gettoniera; Leggi Info; Scheda     = " & Scheda, True)
     log.Msg("Gettoniera; Leggi Info; Seriale    = " & Seriale, True)
