@@ -65,6 +65,52 @@ Public Class Programma
         Next
     End Sub
 
+    ''' <summary>
+    ''' Answers the next dialog of type T (ScriviForm, FormScegliFileBackup...) once it is shown:
+    ''' risposta sets its controls and presses one of its buttons, as a user does.
+    ''' </summary>
+    Public Sub Rispondi(Of T As Form)(ByVal risposta As Action(Of T))
+        Dim attesa As New Timer With {.Interval = 100}
+        AddHandler attesa.Tick, Sub()
+                                    Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
+                                    If f Is Nothing Then Return
+                                    attesa.Dispose()
+                                    risposta(f)
+                                End Sub
+        attesa.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next Save/Open dialog (Mono's own file dialog): types nomeFile and accepts, or
+    ''' cancels when nomeFile is Nothing.
+    ''' </summary>
+    Public Sub RispondiFile(ByVal dialogo As FileDialog, ByVal nomeFile As String)
+        Dim parte = Function(nome As String) GetType(FileDialog).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogo)
+        Dim attesa As New Timer With {.Interval = 100}
+        AddHandler attesa.Tick, Sub()
+                                    Dim f As Form = parte("form")
+                                    If f Is Nothing OrElse Not f.Visible Then Return
+                                    attesa.Dispose()
+                                    If nomeFile Is Nothing Then
+                                        CType(parte("cancelButton"), Button).PerformClick()
+                                    Else
+                                        CType(parte("fileNameComboBox"), ComboBox).Text = nomeFile
+                                        CType(parte("openSaveButton"), Button).PerformClick()
+                                    End If
+                                End Sub
+        attesa.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Picks an IO type (an io_tipi name) in row riga of the IO tab as a user does: the combo's
+    ''' committed choice.
+    ''' </summary>
+    Public Sub ScegliTipoIO(ByVal riga As Integer, ByVal tipo As String)
+        Dim c As PulseIOControl = Form.tblPulseIO.GetControlFromPosition(0, riga)
+        c.cbxTipo.SelectedItem = c.cbxTipo.Items.Cast(Of PulseIOControl.PulseIOType).First(Function(x) x.Nome = tipo)
+        GetType(PulseIOControl).GetMethod("cbxTipo_SelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {c.cbxTipo, EventArgs.Empty})
+    End Sub
+
     Public Function Campo(ByVal nome As String) As Object
         Return GetType(FormGettoMod).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
     End Function

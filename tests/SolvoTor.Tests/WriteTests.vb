@@ -1,0 +1,90 @@
+Imports System.Reflection
+
+''' <summary>
+''' Job 4 (write to the device) from the main window against the stand-in, and the IO rules of
+''' ControlloVariabili that decide whether anything is written.
+''' </summary>
+Public Class WriteTests
+
+    ''' <summary>
+    ''' Presses Write and answers ScriviForm with the chosen parts.
+    ''' </summary>
+    Private Shared Function Scrivi(ByVal p As Programma, ByVal canali As Boolean, ByVal uscite As Boolean) As String
+        p.Rispondi(Of ScriviForm)(Sub(f)
+                                      f.TreeView1.Nodes(0).Checked = canali And uscite
+                                      f.TreeView1.Nodes(0).Nodes(0).Checked = canali
+                                      f.TreeView1.Nodes(0).Nodes(1).Checked = uscite
+                                      f.btnScrivi.PerformClick()
+                                  End Sub)
+        Return p.Premi(p.Form.ButtonScriviSuDevice)
+    End Function
+
+    <Theory>
+    <InlineData("fs")>
+    <InlineData("arm")>
+    Public Sub Scrivi_ConflittoRifiutato_UsciteECanaliScrittiERiletti(ByVal profilo As String)
+        Using p As New Programma(profilo, "--pulse")
+            p.Premi(p.Form.ButtonLeggiDaDevice)
+            Dim moneta As CoinControl = p.Form.tlpMonete.GetControlFromPosition(0, 0)
+            Dim range = p.Form.Gettoniera.AreaP.Monete(0).Parametri(0)
+
+            ' Two credit relays: refused with its message, nothing written.
+            moneta.numValore.Value = 20
+            p.ScegliTipoIO(2, "Credit relay (forced clear)")
+            p.ScegliTipoIO(3, "Credit relay (forced clear)")
+            Assert.EndsWith("(345)", Scrivi(p, True, True))
+            Assert.Contains(p.Messaggi, Function(m) m.Contains("OUT3") And m.Contains("OUT4"))
+
+            ' Outputs only: the relay is written, the coin is not (neither then nor by the refused
+            ' write), and its ranges stay as read.
+            p.ScegliTipoIO(3, "Not used")
+            Assert.EndsWith(": OK", Scrivi(p, False, True))
+            Assert.Equal(range, p.Form.Gettoniera.AreaP.Monete(0).Parametri(0))
+            p.Premi(p.Form.ButtonLeggiDaDevice)
+            Assert.Equal(3, p.Form.Gettoniera.AreaP.InOutPulse(2).ActivateType)
+            Assert.Equal(255, p.Form.Gettoniera.AreaP.InOutPulse(3).ActivateType)
+            Assert.Equal(50, p.Form.Gettoniera.AreaP.Monete(0).Valore)
+
+            ' Channels: the new value is on the device at the next read, the ranges unchanged.
+            moneta.numValore.Value = 20
+            Assert.EndsWith(": OK", Scrivi(p, True, False))
+            p.Premi(p.Form.ButtonLeggiDaDevice)
+            Assert.Equal(20, p.Form.Gettoniera.AreaP.Monete(0).Valore)
+            Assert.Equal(range, p.Form.Gettoniera.AreaP.Monete(0).Parametri(0))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' ControlloVariabili on the eight IOs (OUT1..OUT7 IN2, IN1): tipi gives each ActivateType in hex,
+    ''' "07/20" a warning with Mask2 &amp;H20. 345 = a conflict, 344 = a missing IO, 0 = accepted.
+    ''' </summary>
+    <Theory>
+    <InlineData("02 01 FF FF FF FF FF FF", 0)>
+    <InlineData("02 03 03 FF FF FF FF FF", 345)>
+    <InlineData("03 05 FF FF FF FF 83 FF", 345)>
+    <InlineData("02 FF FF FF FF FF 80 80", 345)>
+    <InlineData("05 FF FF FF FF FF FF FF", 344)>
+    <InlineData("05 FF FF FF FF FF 83 FF", 0)>
+    <InlineData("04 FF FF FF FF FF FF FF", 344)>
+    <InlineData("FF FF FF FF FF FF FF 84", 344)>
+    <InlineData("06 FF FF FF FF FF 83 84", 0)>
+    <InlineData("07/20 03 FF FF FF FF FF FF", 344)>
+    <InlineData("07/40 03 FF FF FF FF FF FF", 0)>
+    Public Sub ControlloVariabili_ConflittiEIONecessari(ByVal tipi As String, ByVal errore As Integer)
+        Using f As New FormGettoMod
+            f.Gettoniera = New Gettoniera(Nothing) With {.Prodotto = Prodotto.AL66, .Software = "u1.2 p2.0.8"}
+            Dim ios = f.Gettoniera.AreaP.InOutPulse
+            Dim voci = tipi.Split(" "c)
+            For i As Integer = 0 To 7
+                Dim parti = voci(i).Split("/"c)
+                ios(i).ActivateType = Convert.ToInt32(parti(0), 16)
+                If parti.Length > 1 Then ios(i).Mask2 = Convert.ToInt32(parti(1), 16)
+            Next
+            f.Errore = 0
+            Dim accettata = CBool(GetType(FormGettoMod).GetMethod("ControlloVariabili", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing))
+            Assert.Equal(errore = 0, accettata)
+            Assert.Equal(errore, f.Errore)
+            If errore = 345 Then Assert.Matches("OUT\d.*(OUT|IN)\d", f.Messaggio)
+        End Using
+    End Sub
+End Class
