@@ -175,9 +175,9 @@ Public Class CMyLog
             Dim file_log As String
             Dim d As DateTime
             Dim num_del As Integer = 0
-            ' Windows file patterns ignore case, so "log*txt" also matches the "Log_" files. Age
-            ' is judged by creation time.
-            For Each file_log In System.IO.Directory.GetFiles(PathDir, "log*txt")
+            ' The pattern matches the "Log_" files whether or not the file system ignores case.
+            ' Age is judged by creation time.
+            For Each file_log In System.IO.Directory.GetFiles(PathDir, "Log*txt")
                 d = File.GetCreationTime(file_log)
                 If d < dtaldilà Then
                     File.Delete(file_log)

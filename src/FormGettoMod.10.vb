@@ -281,7 +281,7 @@ Partial Public Class FormGettoMod
                 .Font = New System.Drawing.Font(LabelEsempio.Font.Name, LabelEsempio.Font.Size, LabelEsempio.Font.Style, LabelEsempio.Font.Unit)
                 .ForeColor = Color.Black
                 .ForeColor = Color.Black
-                .TextAlign = HorizontalAlignment.Right
+                .TextAlign = HorizontalAlignment.Center 'Right hides the digits under Mono
                 .Width = 80
                 .Height = 20
                 .Top = yPos
@@ -300,7 +300,7 @@ Partial Public Class FormGettoMod
                 .Font = New System.Drawing.Font(LabelEsempio.Font.Name, LabelEsempio.Font.Size, LabelEsempio.Font.Style, LabelEsempio.Font.Unit)
                 .ForeColor = Color.Black
                 .ForeColor = Color.Black
-                .TextAlign = HorizontalAlignment.Right
+                .TextAlign = HorizontalAlignment.Center 'Right hides the digits under Mono
                 .Width = 80
                 .Height = 20
                 .Top = yPos

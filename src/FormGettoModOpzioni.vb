@@ -139,11 +139,14 @@ Public Class FormGettoModOpzioni
             prmConfig.backup_max_giorni_da_tenere = 0
         End If
         Save_Config()
+        ' Closed before disposing: under Mono a modal form only disposed leaves its owner disabled.
+        Me.Close()
         Me.Dispose()
     End Sub
 
 
     Private Sub ButtonAnnulla_Click(sender As Object, e As EventArgs) Handles ButtonAnnulla.Click
+        Me.Close()
         Me.Dispose()
     End Sub
 

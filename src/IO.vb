@@ -139,6 +139,7 @@ Public Class Mask
     Public Property Bits As List(Of Boolean)
 
     Public Sub ScriviByte(ByVal value As Byte)
+        Bits.Clear()
         Dim mask As Integer = &H80
         For i As Integer = 0 To 7
             Bits.Add((value And (mask >> i)) <> 0)

@@ -20,7 +20,6 @@ Public Class LanguagesControl
         barra.Controls.AddRange({cbxLingue, btnAggiungi, btnRimuovi, btnScrivi, btnSeleziona, lblCorrente})
         Controls.Add(dgvTesti)
         Controls.Add(barra)
-        cbxLingue.DisplayMember = "Name"
     End Sub
 
     ''' <summary>
@@ -36,6 +35,7 @@ Public Class LanguagesControl
         Dim corrente = _display.CurrentLanguage
         cbxLingue.DataSource = Nothing
         cbxLingue.DataSource = _display.Languages
+        cbxLingue.DisplayMember = "Name"
         cbxLingue.SelectedItem = corrente
         lblCorrente.Text = "Current: Language " & _display.CurrentIndex
     End Sub

@@ -27,6 +27,8 @@ Public Class LicenzaForm
         ' exists.
         File.Move(_licenza.FileName, target)
         MessageBox.Show("Licenza Abilitata", "License", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        ' Closed before disposing: under Mono a modal form only disposed leaves its owner disabled.
+        Me.Close()
         MyBase.Dispose()
     End Sub
 End Class

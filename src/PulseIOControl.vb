@@ -200,8 +200,9 @@ Public Class PulseIOControl
         End If
         Traduci()
 
-        ' Handlers write straight to _io, so the bound controls have to be refreshed from it here.
-        PulseIOBindingSource.ResetCurrentItem()
+        ' Handlers write straight to _io, so the bound controls have to be refreshed from it here
+        ' (ResetBindings: under Mono ResetCurrentItem leaves them as they were).
+        PulseIOBindingSource.ResetBindings(False)
     End Sub
     Public Sub Traduci()
         If _io Is Nothing Then Return
