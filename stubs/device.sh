@@ -7,7 +7,8 @@
 #   stubs/device.sh start <folder> [COMn] [profile] [stand-in options...]
 #   stubs/device.sh stop  <folder> [COMn]
 #
-# profile: fs (FreeScale AL66), arm (ARM AL66FG with display, default), lp (AL66LP), it (AL66 Italy).
+# profile: fs (FreeScale AL66), arm (ARM AL66FG with display, default), lp (AL66LP), it (AL66 Italy),
+# 55 (ARM AL55 in pulse mode; the program switches it to ccTalk and back).
 # Stand-in options: -v (log every request/reply), -a N, -s SERIAL, --no-sorter, --fixed-password,
 # --state FILE.
 # start leaves in <folder>:

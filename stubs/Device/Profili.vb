@@ -41,6 +41,9 @@ Public Class Profilo
             Case "lp", "al66lp"
                 p.Nome = "lp" : p.Scheda = "CSPCMLPV6" : p.CodiceProdotto = "AL66LP"
                 p.Software = "u1.6 A1.2.0" : p.Seriale = 246810 : p.Arm = True : p.LowPower = True
+            Case "55", "al55"
+                p.Nome = "55" : p.Scheda = "CSPCM55V6" : p.CodiceProdotto = "AL55"
+                p.Software = "u1.8 A4.2.0" : p.Seriale = 555123 : p.Arm = True
             Case Else
                 Return Nothing
         End Select
@@ -135,7 +138,7 @@ Public Class Profilo
         If Arm Then
             For a = &H924 To &H93D Step 2 : Scrivi16(m, a, 20) : Next      ' tolerances
             For a = &H93E To &HADD : m(a) = 10 : Next                    ' per-channel tolerances hi/lo
-            m(2886) = 0      ' SelPulse: ccTalk
+            m(2886) = If(Nome = "55", 1, 0)      ' SelPulse: the AL55 starts in pulse mode, the others in ccTalk
             m(2887) = 0      ' outputs on warning
             m(2888) = 1      ' error events
             m(2889) = 1      ' display: type 1

@@ -2,7 +2,7 @@
 ' not the device's firmware and not part of the program. It plays the device on the device end
 ' of a pseudo-terminal pair (see stubs/device.sh) and answers from its own state.
 '
-' Usage: mono DeviceStub.exe <device-end path> [-p fs|arm|lp|it] [-a address] [-s serial]
+' Usage: mono DeviceStub.exe <device-end path> [-p fs|arm|lp|it|55] [-a address] [-s serial]
 '                            [--no-sorter] [--fixed-password] [--state file] [--input file] [-v]
 ' Standard input, and the file of --input (followed as it grows, like tail -F), take coin
 ' insertions, one per line:
@@ -51,7 +51,7 @@ Module Program
         End While
         Dim prof = Profilo.Crea(nomeProfilo)
         If percorso Is Nothing Or prof Is Nothing Or indirizzo < 2 Or indirizzo > 254 Or indirizzo = 53 Then
-            Console.Error.WriteLine("usage: DeviceStub.exe <pty path> [-p fs|arm|lp|it] [-a address] [-s serial] [--no-sorter] [--fixed-password] [--state file] [--input file] [-v]")
+            Console.Error.WriteLine("usage: DeviceStub.exe <pty path> [-p fs|arm|lp|it|55] [-a address] [-s serial] [--no-sorter] [--fixed-password] [--state file] [--input file] [-v]")
             Return 2
         End If
         If seriale > 1 Then prof.Seriale = seriale
