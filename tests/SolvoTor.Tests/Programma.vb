@@ -65,6 +65,56 @@ Public Class Programma
         Next
     End Sub
 
+    ''' <summary>
+    ''' Answers the next window of the given type that the program opens (a modal dialog) from a
+    ''' WinForms timer: azione runs once on it, as the user's hand would.
+    ''' </summary>
+    Public Shared Sub RispondiForm(ByVal tipo As String, ByVal azione As Action(Of Form))
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = tipo AndAlso x.Visible)
+                               If f Is Nothing Then Return
+                               t.Dispose()
+                               azione(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next file dialog (Mono's own window) with the file name, or cancels it when
+    ''' nome is Nothing.
+    ''' </summary>
+    Public Shared Sub RispondiFile(ByVal nome As String)
+        RispondiForm("DialogForm", Sub(f)
+                                   Dim controlli = f.Controls.Cast(Of Control)
+                                   If nome Is Nothing Then
+                                       controlli.OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick()
+                                       Return
+                                   End If
+                                   controlli.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = nome
+                                   controlli.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Presses the write button and answers ScriviForm: writes the chosen part (node 0 channels,
+    ''' 1 IO) and returns the status line, or cancels it when parte is -1.
+    ''' </summary>
+    Public Function ScriviParte(ByVal parte As Integer, Optional ByVal secondi As Integer = 60) As String
+        RispondiForm("ScriviForm", Sub(f)
+                                   Dim s = DirectCast(f, ScriviForm)
+                                   If parte < 0 Then s.btnAnnulla.PerformClick() : Return
+                                   s.TreeView1.Nodes(0).Checked = False
+                                   For n = 0 To 1
+                                       s.TreeView1.Nodes(0).Nodes(n).Checked = (n = parte)
+                                   Next
+                                   s.btnScrivi.PerformClick()
+                               End Sub)
+        Form.ButtonScriviSuDevice.Visible = True
+        Form.ButtonScriviSuDevice.PerformClick()
+        Return If(parte < 0, Form.ToolStripStatusLabelAutoma.Text, Attendi(secondi))
+    End Function
+
     Public Function Campo(ByVal nome As String) As Object
         Return GetType(FormGettoMod).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
     End Function
