@@ -23,7 +23,7 @@ Public Class FileTests
             Assert.EndsWith("(345)", p.Premi(p.Form.ButtonSalvaFile))
 
             p.ScegliTipoIO(3, "Not used")
-            p.RispondiFile(p.Form.SaveFileDialog1, nome)
+            Programma.RispondiFile(nome)
             Assert.EndsWith(": OK", p.Premi(p.Form.ButtonSalvaFile))
             Dim testo = File.ReadAllText(nome)
             Assert.Contains("[VersioneFile]", testo)
@@ -31,14 +31,14 @@ Public Class FileTests
 
             ' Cancelling the dialog saves nothing.
             File.Delete(nome)
-            p.RispondiFile(p.Form.SaveFileDialog1, Nothing)
+            Programma.RispondiFile(Nothing)
             Assert.DoesNotContain(": OK", p.Premi(p.Form.ButtonSalvaFile))
             Assert.False(File.Exists(nome))
             File.WriteAllText(nome, testo)
 
             moneta.numValore.Value = 20
             p.ScegliTipoIO(2, "Not used")
-            p.RispondiFile(p.Form.OpenFileDialog1, nome)
+            Programma.RispondiFile(nome)
             Assert.EndsWith(": OK", p.Premi(p.Form.ButtonOpenFile))
             Assert.Equal(50, moneta.numValore.Value)
             Assert.Equal(3, p.Form.Gettoniera.AreaP.InOutPulse(2).ActivateType)
@@ -48,7 +48,7 @@ Public Class FileTests
             File.WriteAllText(estraneo, testo.Replace("prodotto=" & prodotto, "prodotto=AL55"))
             moneta.numValore.Value = 20
             p.Messaggi.Clear()
-            p.RispondiFile(p.Form.OpenFileDialog1, estraneo)
+            Programma.RispondiFile(estraneo)
             Assert.EndsWith("(35)", p.Premi(p.Form.ButtonOpenFile))
             Assert.Equal(20, moneta.numValore.Value)
             Dim messaggio = Assert.Single(p.Messaggi)
@@ -69,7 +69,7 @@ Public Class FileTests
             moneta.numValore.Value = 20
 
             Dim elencati As String() = Nothing
-            p.Rispondi(Of FormScegliFileBackup)(Sub(f)
+            Programma.Rispondi(Of FormScegliFileBackup)(Sub(f)
                                                     elencati = f.Controls.OfType(Of ListBox).Single.Items.Cast(Of String).ToArray
                                                     f.CancelButton.PerformClick()
                                                 End Sub)
@@ -77,7 +77,7 @@ Public Class FileTests
             Assert.Equal(backup.OrderBy(Function(x) x), elencati.OrderBy(Function(x) x))
             Assert.Equal(20, moneta.numValore.Value)
 
-            p.Rispondi(Of FormScegliFileBackup)(Sub(f)
+            Programma.Rispondi(Of FormScegliFileBackup)(Sub(f)
                                                     f.Controls.OfType(Of ListBox).Single.SelectedIndex = 0
                                                     f.AcceptButton.PerformClick()
                                                 End Sub)

@@ -87,36 +87,8 @@ Public Class Programma
     ''' Answers the next dialog of type T (ScriviForm, FormScegliFileBackup...) once it is shown:
     ''' risposta sets its controls and presses one of its buttons, as a user does.
     ''' </summary>
-    Public Sub Rispondi(Of T As Form)(ByVal risposta As Action(Of T))
-        Dim attesa As New Timer With {.Interval = 100}
-        AddHandler attesa.Tick, Sub()
-                                    Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
-                                    If f Is Nothing Then Return
-                                    attesa.Dispose()
-                                    risposta(f)
-                                End Sub
-        attesa.Start()
-    End Sub
-
-    ''' <summary>
-    ''' Answers the next Save/Open dialog (Mono's own file dialog): types nomeFile and accepts, or
-    ''' cancels when nomeFile is Nothing.
-    ''' </summary>
-    Public Sub RispondiFile(ByVal dialogo As FileDialog, ByVal nomeFile As String)
-        Dim parte = Function(nome As String) GetType(FileDialog).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogo)
-        Dim attesa As New Timer With {.Interval = 100}
-        AddHandler attesa.Tick, Sub()
-                                    Dim f As Form = parte("form")
-                                    If f Is Nothing OrElse Not f.Visible Then Return
-                                    attesa.Dispose()
-                                    If nomeFile Is Nothing Then
-                                        CType(parte("cancelButton"), Button).PerformClick()
-                                    Else
-                                        CType(parte("fileNameComboBox"), ComboBox).Text = nomeFile
-                                        CType(parte("openSaveButton"), Button).PerformClick()
-                                    End If
-                                End Sub
-        attesa.Start()
+    Public Shared Sub Rispondi(Of T As Form)(ByVal risposta As Action(Of T))
+        RispondiForm(GetType(T).Name, Sub(f) risposta(DirectCast(f, T)))
     End Sub
 
     ''' <summary>
@@ -128,6 +100,56 @@ Public Class Programma
         c.cbxTipo.SelectedItem = c.cbxTipo.Items.Cast(Of PulseIOControl.PulseIOType).First(Function(x) x.Nome = tipo)
         GetType(PulseIOControl).GetMethod("cbxTipo_SelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {c.cbxTipo, EventArgs.Empty})
     End Sub
+
+    ''' <summary>
+    ''' Answers the next window of the given type that the program opens (a modal dialog) from a
+    ''' WinForms timer: azione runs once on it, as the user's hand would.
+    ''' </summary>
+    Public Shared Sub RispondiForm(ByVal tipo As String, ByVal azione As Action(Of Form))
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = tipo AndAlso x.Visible)
+                               If f Is Nothing Then Return
+                               t.Dispose()
+                               azione(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next file dialog (Mono's own window) with the file name, or cancels it when
+    ''' nome is Nothing.
+    ''' </summary>
+    Public Shared Sub RispondiFile(ByVal nome As String)
+        RispondiForm("DialogForm", Sub(f)
+                                   Dim controlli = f.Controls.Cast(Of Control)
+                                   If nome Is Nothing Then
+                                       controlli.OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick()
+                                       Return
+                                   End If
+                                   controlli.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = nome
+                                   controlli.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Presses the write button and answers ScriviForm: writes the chosen part (node 0 channels,
+    ''' 1 IO) and returns the status line, or cancels it when parte is -1.
+    ''' </summary>
+    Public Function ScriviParte(ByVal parte As Integer, Optional ByVal secondi As Integer = 60) As String
+        RispondiForm("ScriviForm", Sub(f)
+                                   Dim s = DirectCast(f, ScriviForm)
+                                   If parte < 0 Then s.btnAnnulla.PerformClick() : Return
+                                   s.TreeView1.Nodes(0).Checked = False
+                                   For n = 0 To 1
+                                       s.TreeView1.Nodes(0).Nodes(n).Checked = (n = parte)
+                                   Next
+                                   s.btnScrivi.PerformClick()
+                               End Sub)
+        Form.ButtonScriviSuDevice.Visible = True
+        Form.ButtonScriviSuDevice.PerformClick()
+        Return If(parte < 0, Form.ToolStripStatusLabelAutoma.Text, Attendi(secondi))
+    End Function
 
     Public Function Campo(ByVal nome As String) As Object
         Return GetType(FormGettoMod).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)

@@ -34,24 +34,6 @@ Public Class UpgradeTests
     End Sub
 
     ''' <summary>
-    ''' Answers the window's open-file dialog as a user does (Mono's dialog): name typed, Open.
-    ''' </summary>
-    Private Shared Function RispondiFile(ByVal p As Programma, ByVal nome As String) As Timer
-        Dim dialogo = p.Form.OpenFileDialog1
-        Dim interno = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogo)
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               Dim finestra As Form = GetType(CommonDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogo)
-                               If finestra Is Nothing OrElse Not finestra.Visible Then Return
-                               t.Stop()
-                               CType(interno("fileNameComboBox"), ComboBox).Text = nome
-                               CType(interno("openSaveButton"), Button).PerformClick()
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
-    ''' <summary>
     ''' The CRC the stand-in reports for the application ("app-valid True crc") or the sorter.
     ''' </summary>
     Private Shared Function Crc(ByVal p As Programma, ByVal prima As String) As String
@@ -62,10 +44,9 @@ Public Class UpgradeTests
 
     Private Shared Function Sorter(ByVal p As Programma, ByVal u20 As String) As String
         p.Premi(p.Form.ButtonCercaGetto)
-        Using RispondiFile(p, u20)
-            p.Form.btn_upgradeSorter.PerformClick()
-            Return p.Attendi()
-        End Using
+        Programma.RispondiFile(u20)
+        p.Form.btn_upgradeSorter.PerformClick()
+        Return p.Attendi()
     End Function
 
     <Fact>

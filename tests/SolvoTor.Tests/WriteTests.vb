@@ -10,7 +10,7 @@ Public Class WriteTests
     ''' Presses Write and answers ScriviForm with the chosen parts.
     ''' </summary>
     Private Shared Function Scrivi(ByVal p As Programma, ByVal canali As Boolean, ByVal uscite As Boolean) As String
-        p.Rispondi(Of ScriviForm)(Sub(f)
+        Programma.Rispondi(Of ScriviForm)(Sub(f)
                                       f.TreeView1.Nodes(0).Checked = canali And uscite
                                       f.TreeView1.Nodes(0).Nodes(0).Checked = canali
                                       f.TreeView1.Nodes(0).Nodes(1).Checked = uscite
