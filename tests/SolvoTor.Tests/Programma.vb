@@ -134,15 +134,15 @@ Public Class Programma
 
     ''' <summary>
     ''' Presses the write button and answers ScriviForm: writes the chosen part (node 0 channels,
-    ''' 1 IO) and returns the status line, or cancels it when parte is -1.
+    ''' 1 IO, 2 all) and returns the status line, or cancels it when parte is -1.
     ''' </summary>
     Public Function ScriviParte(ByVal parte As Integer, Optional ByVal secondi As Integer = 60) As String
         RispondiForm("ScriviForm", Sub(f)
                                    Dim s = DirectCast(f, ScriviForm)
                                    If parte < 0 Then s.btnAnnulla.PerformClick() : Return
-                                   s.TreeView1.Nodes(0).Checked = False
+                                   s.TreeView1.Nodes(0).Checked = (parte = 2)
                                    For n = 0 To 1
-                                       s.TreeView1.Nodes(0).Nodes(n).Checked = (n = parte)
+                                       s.TreeView1.Nodes(0).Nodes(n).Checked = (n = parte Or parte = 2)
                                    Next
                                    s.btnScrivi.PerformClick()
                                End Sub)

@@ -6,19 +6,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class WriteTests
 
-    ''' <summary>
-    ''' Presses Write and answers ScriviForm with the chosen parts.
-    ''' </summary>
-    Private Shared Function Scrivi(ByVal p As Programma, ByVal canali As Boolean, ByVal uscite As Boolean) As String
-        Programma.Rispondi(Of ScriviForm)(Sub(f)
-                                      f.TreeView1.Nodes(0).Checked = canali And uscite
-                                      f.TreeView1.Nodes(0).Nodes(0).Checked = canali
-                                      f.TreeView1.Nodes(0).Nodes(1).Checked = uscite
-                                      f.btnScrivi.PerformClick()
-                                  End Sub)
-        Return p.Premi(p.Form.ButtonScriviSuDevice)
-    End Function
-
     <Theory>
     <InlineData("fs")>
     <InlineData("arm")>
@@ -32,13 +19,13 @@ Public Class WriteTests
             moneta.numValore.Value = 20
             p.ScegliTipoIO(2, "Credit relay (forced clear)")
             p.ScegliTipoIO(3, "Credit relay (forced clear)")
-            Assert.EndsWith("(345)", Scrivi(p, True, True))
+            Assert.EndsWith("(345)", p.ScriviParte(2))
             Assert.Contains(p.Messaggi, Function(m) m.Contains("OUT3") And m.Contains("OUT4"))
 
             ' Outputs only: the relay is written, the coin is not (neither then nor by the refused
             ' write), and its ranges stay as read.
             p.ScegliTipoIO(3, "Not used")
-            Assert.EndsWith(": OK", Scrivi(p, False, True))
+            Assert.EndsWith(": OK", p.ScriviParte(1))
             Assert.Equal(range, p.Form.Gettoniera.AreaP.Monete(0).Parametri(0))
             p.Premi(p.Form.ButtonLeggiDaDevice)
             Assert.Equal(3, p.Form.Gettoniera.AreaP.InOutPulse(2).ActivateType)
@@ -47,7 +34,7 @@ Public Class WriteTests
 
             ' Channels: the new value is on the device at the next read, the ranges unchanged.
             moneta.numValore.Value = 20
-            Assert.EndsWith(": OK", Scrivi(p, True, False))
+            Assert.EndsWith(": OK", p.ScriviParte(0))
             p.Premi(p.Form.ButtonLeggiDaDevice)
             Assert.Equal(20, p.Form.Gettoniera.AreaP.Monete(0).Valore)
             Assert.Equal(range, p.Form.Gettoniera.AreaP.Monete(0).Parametri(0))
