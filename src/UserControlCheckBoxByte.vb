@@ -44,8 +44,9 @@ Public Class UserControlCheckBoxByte
     End Sub
 
     Private Sub MyCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        If LeggiByte() = _valore Then Return
-        _valore = LeggiByte()
+        Dim letto As Integer = LeggiByte()
+        If letto = _valore Then Return
+        _valore = letto
         RaiseEvent ValoreChanged(Me, EventArgs.Empty)
     End Sub
 

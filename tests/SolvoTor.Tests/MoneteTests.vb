@@ -48,18 +48,14 @@ Public Class MoneteTests
         End Sub
     End Class
 
-    Private Shared Function Privato(ByVal o As Object, ByVal nome As String) As FieldInfo
-        Return o.GetType.GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance)
-    End Function
-
     ''' <summary>The program-coins window polls the device and has taken its insertion counter.</summary>
     Private Shared Function InLettura(ByVal f As FormGettoModProgMonete) As Boolean
-        Return CInt(Privato(f, "am").GetValue(f)) = 2 AndAlso CInt(Privato(f, "_counter").GetValue(f)) >= 0
+        Return CInt(Programma.Privato(f, "am").GetValue(f)) = 2 AndAlso CInt(Programma.Privato(f, "_counter").GetValue(f)) >= 0
     End Function
 
     ''' <summary>The hardware-test window has polled the device once and taken its event counter.</summary>
     Private Shared Function InLettura(ByVal f As FormGettoModTestHw) As Boolean
-        Return f.Timer1.Interval = 1 AndAlso CInt(Privato(f, "event_counter_getto_buffer_credit_save").GetValue(f)) >= 0
+        Return f.Timer1.Interval = 1 AndAlso CInt(Programma.Privato(f, "event_counter_getto_buffer_credit_save").GetValue(f)) >= 0
     End Function
 
     Private Shared Function Intervallo(ByVal f As FormGettoModProgMonete, ByVal i As Integer) As RangeControl
@@ -154,7 +150,7 @@ Public Class MoneteTests
                     If Not InLettura(f) OrElse f.dgvLetture.Rows.Count < inserite Then Return False
                     If inserite < 3 Then p.InserisciMoneta(1) : inserite += 1 : Return False
                     letture = f.Letture.ToArray : salvati = f.Moneta.Parametri.Clone
-                    Dim tolleranza = Privato(f, "toll_scelta_scelto")
+                    Dim tolleranza = Programma.Privato(f, "toll_scelta_scelto")
                     For t = 0 To 3
                         tolleranza.SetValue(f, [Enum].ToObject(tolleranza.FieldType, t))
                         f.rdoNuovo.Checked = True
@@ -215,7 +211,7 @@ Public Class MoneteTests
                     If righe < inserite Then Return False
                     If inserite < monete.Length Then p.InserisciMoneta(monete(inserite)) : inserite += 1 : Return False
                     If percorso Is Nothing Then
-                        If Privato(f.Led1, "stato_led").GetValue(f.Led1) <> UserControlLed.LED_STATUS.ROTATE Then Return False
+                        If Programma.Privato(f.Led1, "stato_led").GetValue(f.Led1) <> UserControlLed.LED_STATUS.ROTATE Then Return False
                         eventi = f.dgvMain.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToArray
                         contatori = Enumerable.Range(0, 3).Select(Function(y) f.pnlMain.GetControlFromPosition(3, y).Text).ToArray
                         ' the sorter path of channel 2 changed in its row, then a coin of channel 2

@@ -151,8 +151,15 @@ Public Class Programma
         Return If(parte < 0, Form.ToolStripStatusLabelAutoma.Text, Attendi(secondi))
     End Function
 
+    ''' <summary>
+    ''' A private field of a window or control of the program.
+    ''' </summary>
+    Public Shared Function Privato(ByVal o As Object, ByVal nome As String) As FieldInfo
+        Return o.GetType.GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
     Public Function Campo(ByVal nome As String) As Object
-        Return GetType(FormGettoMod).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+        Return Privato(Form, nome).GetValue(Form)
     End Function
 
     ''' <summary>

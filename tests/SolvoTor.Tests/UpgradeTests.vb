@@ -17,17 +17,13 @@ Public Class UpgradeTests
     Private Shared ReadOnly SorterHex As String() = {":020000040000FA", ":10000000000102030405060708090A0B0C0D0E0F78",
                                                      ":04002000AA550102DA", ":00000001FF"}
 
-    Private Shared Function Membro(ByVal nome As String) As FieldInfo
-        Return GetType(FormGettoMod).GetField(nome, BindingFlags.NonPublic Or BindingFlags.Instance)
-    End Function
-
     ''' <summary>
     ''' The .u19 the upgrade call reads (info_procedura.fileNameU19, as Scegli_File leaves it).
     ''' </summary>
     Private Shared Sub ImpostaFileU19(ByVal p As Programma, ByVal righe As String())
         Dim nome = Path.Combine(p.Cartella, "AL66FG_2.0.4.u19")
         File.WriteAllLines(nome, righe)
-        Dim campo = Membro("info_procedura")
+        Dim campo = Programma.Privato(p.Form, "info_procedura")
         Dim info As ValueType = campo.GetValue(p.Form)
         info.GetType.GetField("fileNameU19").SetValue(info, nome)
         campo.SetValue(p.Form, info)
@@ -71,8 +67,8 @@ Public Class UpgradeTests
                 t.Start()
                 ' The automaton entered at its upgrade state, behind the licence check. The licence
                 ' update after the upgrade then fails (no licence) and the device is found again.
-                Membro("azione_richiesta").SetValue(p.Form, [Enum].Parse(Membro("azione_richiesta").FieldType, "UPGRADE_FW"))
-                Membro("stato_automa").SetValue(p.Form, [Enum].Parse(Membro("stato_automa").FieldType, "UPGRADE_FW"))
+                Programma.Privato(p.Form, "azione_richiesta").SetValue(p.Form, [Enum].Parse(Programma.Privato(p.Form, "azione_richiesta").FieldType, "UPGRADE_FW"))
+                Programma.Privato(p.Form, "stato_automa").SetValue(p.Form, [Enum].Parse(Programma.Privato(p.Form, "stato_automa").FieldType, "UPGRADE_FW"))
                 Assert.EndsWith(": OK", p.Attendi())
             End Using
             Assert.Contains("4/4", contatori)
