@@ -627,7 +627,7 @@ Partial Public Class FormGettoMod
 
         '*** OPZIONI_3 ***
 
-        Gettoniera.AreaP.DisableAutoprogrammazione = 0
+        Gettoniera.AreaP.DisableAutoprogrammazione = If(RadioButtonAutoProg0.Checked, 1, 0)
 
         '*** sezione bonus
         Gettoniera.AreaP.BonusToutAccumuloSec = NumericUpDownBonusTimeoutSec.Value

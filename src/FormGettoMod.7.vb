@@ -61,9 +61,9 @@ Partial Public Class FormGettoMod
 
         log.Msg("Controllo Variabili; stesso canale", True)
         For Each moneta In From moneta1 In Gettoniera.AreaP.Monete Where moneta1.Abilitata
-            ' The reference is the first coin with the same ID. When that is the coin itself,
-            ' value, currency and separator match and nothing is reported.
-            Dim monetaConControllo = Gettoniera.AreaP.Monete.FirstOrDefault(Function(monetaControl) moneta.ID = monetaControl.ID)
+            ' The reference is the first enabled coin on the same channel. When that is the coin
+            ' itself, value, currency and separator match and nothing is reported.
+            Dim monetaConControllo = Gettoniera.AreaP.Monete.FirstOrDefault(Function(monetaControl) monetaControl.Abilitata AndAlso moneta.Canale = monetaControl.Canale)
 
             If monetaConControllo Is Nothing Then
                 Continue For

@@ -77,6 +77,7 @@ Public Class OpzioniTests
             p.Form.RadioButtonCfgSw_8.Checked = True
             Assert.Equal(50D, p.Form.numAccumulatoreStep.Value)
 
+            p.Form.RadioButtonAutoProg0.Checked = True
             Assert.EndsWith(": OK", p.ScriviParte(1))
             Assert.EndsWith(": OK", p.Premi(p.Form.ButtonLeggiDaDevice))
             Dim a = p.Form.Gettoniera.AreaP
@@ -91,6 +92,13 @@ Public Class OpzioniTests
             Assert.True(p.Form.RadioButtonCfgSw_8.Checked)
             Assert.True(p.Form.CheckBoxEnBonus.Checked)
             Assert.Equal(100D, importo(1).Value)
+            Assert.True(p.Form.RadioButtonAutoProg0.Checked)
+
+            ' Self-programming Mode 2 replaces Disabled.
+            p.Form.RadioButtonAutoProg2.Checked = True
+            Assert.EndsWith(": OK", p.ScriviParte(1))
+            Assert.EndsWith(": OK", p.Premi(p.Form.ButtonLeggiDaDevice))
+            Assert.True(p.Form.RadioButtonAutoProg2.Checked)
         End Using
     End Sub
 

@@ -38,6 +38,24 @@ Public Class WriteTests
             p.Premi(p.Form.ButtonLeggiDaDevice)
             Assert.Equal(20, p.Form.Gettoniera.AreaP.Monete(0).Valore)
             Assert.Equal(range, p.Form.Gettoniera.AreaP.Monete(0).Parametri(0))
+
+            ' Coin B with another value on coin A's channel: refused (340), nothing written.
+            Dim monetaB As CoinControl = p.Form.tlpMonete.GetControlFromPosition(0, 1)
+            monetaB.chkAbilita.Checked = True
+            monetaB.numCanale.Value = 1
+            Assert.EndsWith("(340)", p.ScriviParte(2))
+            Assert.Contains(p.Messaggi, Function(m) m.EndsWith(Traduci(FRASI.SAME_CHANNEL, OPZIONI_TRADUCI_FRASE.AS_IT_IS)))
+            p.Premi(p.Form.ButtonLeggiDaDevice)
+            Assert.Equal(2, p.Form.Gettoniera.AreaP.Monete(1).Canale)
+            ' The same value, currency and sorter path on one channel: written and read back.
+            monetaB = p.Form.tlpMonete.GetControlFromPosition(0, 1)
+            monetaB.chkAbilita.Checked = True
+            monetaB.numCanale.Value = 1
+            monetaB.numValore.Value = 20
+            monetaB.numSeparatore.Value = p.Form.Gettoniera.AreaP.Monete(0).Separatore
+            Assert.EndsWith(": OK", p.ScriviParte(0))
+            p.Premi(p.Form.ButtonLeggiDaDevice)
+            Assert.Equal({1, 20}, {p.Form.Gettoniera.AreaP.Monete(1).Canale, p.Form.Gettoniera.AreaP.Monete(1).Valore})
         End Using
     End Sub
 
