@@ -452,7 +452,7 @@ Partial Public Class FormGettoMod
                     Dim formProgMonete As New FormGettoModProgMonete()
                     formProgMonete.objGetto = Me.objGetto
                     formProgMonete.Gettoniera = Me.Gettoniera
-                    formProgMonete.ShowDialog()
+                    flagOK = formProgMonete.Apri_Form(cr)
 
 
                     If flagOK Then
@@ -463,7 +463,12 @@ Partial Public Class FormGettoMod
                     End If
                     Form_ScriviVariabili()
                     objGetto.Tx_CCTalk_Reset(100, 5)
-                    Me.stato_automa = STATI_AUTOMA.FINE_OK
+                    If flagOK Then
+                        Me.stato_automa = STATI_AUTOMA.FINE_OK
+                    Else
+                        Errore = cr
+                        Me.stato_automa = STATI_AUTOMA.FINE_ERRORE
+                    End If
 
 
                 Case STATI_AUTOMA.LEGGI_DA_DISPOSITIVO

@@ -132,6 +132,29 @@ Public Class MoneteTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ProgrammaMonete_DispositivoFermo_ErroreAllaFinestraPrincipale()
+        Using p As New Programma("fs")
+            Assert.EndsWith(": OK", p.Premi(p.Form.ButtonLeggiDaDevice))
+            ' The stand-in paused while the window polls it: the window ends on its own.
+            Dim fermo = False
+            Using u As New Utente(Of FormGettoModProgMonete)(
+                Function(f)
+                    If Not fermo And InLettura(f) Then
+                        Dim pid = File.ReadAllText(Path.Combine(p.Cartella, "COM3.pids")).Split().Last(Function(x) x <> "")
+                        Process.Start("kill", "-STOP " & pid).WaitForExit()
+                        fermo = True
+                    End If
+                    Return fermo
+                End Function)
+                Dim esito = p.Premi(p.Form.ButtonProgramMonete, 120)
+                u.Verifica()
+                Assert.EndsWith("(" & CInt(ModuleCodiciErrore.CODICI_RESULT_COLLAUDO.ERRORE) & ")", esito)
+                Assert.Equal(Drawing.Color.Red, p.Form.ToolStripStatusLabelAutoma.ForeColor)
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The ranges computed from the same readings for each tolerance, as a new coin and as a widened
     ''' one. Parameters 3 and 4 of ARM boards, which have rules of their own, are left out.
