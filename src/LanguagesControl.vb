@@ -59,7 +59,15 @@ Public Class LanguagesControl
     End Sub
 
     Private Sub btnScrivi_Click(sender As Object, e As EventArgs) Handles btnScrivi.Click
-        Esegui(AddressOf _display.WriteLanguages)
+        Esegui(Sub()
+                   _display.WriteLanguages()
+                   ' The device closes up the gaps left by removals: show it as it now holds the
+                   ' languages, read as Read Data does.
+                   CcTalkCommand.CcTalk.Open(True, True)
+                   _display.Device.GetDisplay()
+                   CcTalkCommand.CcTalk.Close()
+                   SetControl(_display.Device.Display)
+               End Sub)
     End Sub
 
     Private Sub btnSeleziona_Click(sender As Object, e As EventArgs) Handles btnSeleziona.Click

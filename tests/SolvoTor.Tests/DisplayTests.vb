@@ -30,6 +30,7 @@ Public Class DisplayTests
             Dim griglia = Controlli(lc).OfType(Of DataGridView).Single
             griglia.Rows(1).Cells(0).Value = "CREDITO X"
             bottone("Write").PerformClick()
+            scegli("Language 2")
             bottone("Select").PerformClick()
 
             Assert.EndsWith(": OK", p.Premi(p.Form.ButtonLeggiDaDevice))
@@ -42,7 +43,14 @@ Public Class DisplayTests
             scegli("Language 1")
             bottone("Remove").PerformClick()
             bottone("Write").PerformClick()
+            ' The written list is numbered as the device now holds it: language 2 became 1.
+            Assert.Equal({"Language 0", "Language 1"}, nomi())
+            scegli("Language 1")
+            bottone("Select").PerformClick()
+            Assert.Contains("display language 1,", p.StatoDispositivo())
+            Assert.Equal("Current: Language 1", Controlli(lc).OfType(Of Label).Single.Text)
             Assert.EndsWith(": OK", p.Premi(p.Form.ButtonLeggiDaDevice))
+            Assert.Equal(1, p.Form.Gettoniera.Display.CurrentIndex)
             p.Form.TabControl1.SelectedTab = p.Form.tabDisplay
             Assert.Equal({"Language 0", "Language 1"}, nomi())
             scegli("Language 1")
