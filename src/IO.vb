@@ -12,7 +12,9 @@ Public Class Licenza
     Public Property FileName As String
 
     Public Sub Genera()
-        MAC = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces(0).GetPhysicalAddress.ToString
+        ' The first interface with an address (under Mono interface 0 is the loopback, which has none).
+        Dim schede = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces
+        MAC = If(schede.FirstOrDefault(Function(n) n.GetPhysicalAddress.ToString <> ""), schede(0)).GetPhysicalAddress.ToString
         Abilita = False
         DataInizio = Date.Today.ToString("yyyyMMdd")
         DataFine = Date.Today.AddYears(1).ToString("yyyyMMdd")
@@ -48,7 +50,8 @@ Public Class Licenza
     End Sub
 
     Public Function Controlla() As Boolean
-        If MAC <> System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces(0).GetPhysicalAddress.ToString Then Throw New Exception("MAC diverso")
+        Dim schede = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces
+        If MAC <> If(schede.FirstOrDefault(Function(n) n.GetPhysicalAddress.ToString <> ""), schede(0)).GetPhysicalAddress.ToString Then Throw New Exception("MAC diverso")
         If Abilita = False Then Throw New Exception("Non abilitata")
         Dim DataOggi As String = Date.Today.ToString("yyyyMMdd")
         If DataOggi < DataInizio Or DataOggi > DataFine Then Throw New Exception("Periodo non valido")

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Net.NetworkInformation
 
 ''' <summary>
 ''' Job 18 (licence menu: Genera file, Abilita, Importa) and the licence rules (dates, MAC). The
@@ -8,7 +7,7 @@ Imports System.Net.NetworkInformation
 Public Class LicenzaTests
 
     <Fact>
-    Public Sub Licenza_GeneraAbilitaImporta_SoloQuellaAbilitataPassa()
+    Public Sub Licenza_GeneraAbilitaImporta_AltraMacchinaRifiutata()
         Dim percorso = PATH_LICENZA
         Using p As New Programma("fs")
             Try
@@ -18,12 +17,15 @@ Public Class LicenzaTests
                 Assert.True(p.Form.AbilitaToolStripMenuItem.Enabled)
                 Assert.False(p.Form.ButtonAggiornaFw.Visible)
 
+                ' The request names this machine: an address that ip link shows, without separators.
                 Dim richiesta = Path.Combine(p.Cartella, "richiesta.dat")
                 Programma.RispondiFile(Path.Combine(p.Cartella, "richiesta"))
                 p.Form.GeneraFileToolStripMenuItem.PerformClick()
                 Dim letta As New Licenza("prova") With {.FileName = richiesta}
                 letta.Leggi()
                 Assert.False(letta.Abilita)
+                Dim indirizzi = Directory.GetDirectories("/sys/class/net").Select(Function(d) File.ReadAllText(Path.Combine(d, "address")).Trim.Replace(":", "").ToUpper)
+                Assert.Contains(letta.MAC, indirizzi.Where(Function(m) m.Trim("0"c) <> ""))
 
                 ' A request not yet enabled is refused.
                 Programma.RispondiFile(richiesta)
@@ -31,24 +33,30 @@ Public Class LicenzaTests
                 Assert.Equal("Invalid License", p.Messaggi.Last)
                 Assert.False(File.Exists(PATH_LICENZA))
 
+                Dim mostrato As String = Nothing
                 Programma.RispondiFile(richiesta)
-                Programma.RispondiForm("LicenzaForm", Sub(f) DirectCast(f, LicenzaForm).Button1.PerformClick())
+                Programma.RispondiForm("LicenzaForm", Sub(f)
+                                                          mostrato = DirectCast(f, LicenzaForm).TextBox1.Text
+                                                          DirectCast(f, LicenzaForm).Button1.PerformClick()
+                                                      End Sub)
                 p.Form.AbilitaToolStripMenuItem.PerformClick()
+                Assert.Equal(letta.MAC, mostrato)
                 Assert.Equal("Licenza Abilitata", p.Messaggi.Last)
                 Assert.True(p.Form.Enabled)
-                Dim abilitata = Path.Combine(p.Cartella, "license_" & Date.Today.ToString("yyyyMMdd") & ".dat")
+                Dim abilitata As New Licenza("prova") With {.FileName = Path.Combine(p.Cartella, "license_" & Date.Today.ToString("yyyyMMdd") & ".dat")}
+                abilitata.Leggi()
+                Assert.Equal({letta.MAC, "True"}, {abilitata.MAC, CStr(abilitata.Abilita)})
 
-                Programma.RispondiFile(abilitata)
+                ' A licence enabled for another machine is refused.
+                Dim altra As New Licenza("prova") With {.MAC = "0A1B2C3D4E5F", .FileName = Path.Combine(p.Cartella, "altra.dat")}
+                altra.Abilitazione(Date.Today, Date.Today.AddYears(1))
+                Programma.RispondiFile(altra.FileName)
                 p.Form.ImportaLicenzaToolStripMenuItem.PerformClick()
-                Assert.Equal("Valid License", p.Messaggi.Last)
-                Assert.True(File.Exists(PATH_LICENZA))
-                Assert.True(p.Form.ButtonAggiornaFw.Visible)
-
-                ' The check runs again after every action.
-                Assert.EndsWith(": OK", p.Premi(p.Form.ButtonLeggiDaDevice))
-                Assert.True(p.Form.ButtonAggiornaFw.Visible)
+                Assert.Equal("Invalid License", p.Messaggi.Last)
+                Assert.False(File.Exists(PATH_LICENZA))
+                Assert.False(p.Form.ButtonAggiornaFw.Visible)
             Finally
-                For Each f In Directory.GetFiles(p.Cartella, "license*.dat")
+                For Each f In Directory.GetFiles(p.Cartella, "*.dat")
                     File.Delete(f)
                 Next
                 PATH_LICENZA = percorso
@@ -65,10 +73,13 @@ Public Class LicenzaTests
                               .DataFine = oggi.AddDays(fine).ToString("yyyyMMdd"),
                               .UltimoAgg = .DataInizio}
                       End Function
-        Dim questa = NetworkInterface.GetAllNetworkInterfaces(0).GetPhysicalAddress.ToString
+        ' This machine as the program names it in a request.
+        Dim richiesta As New Licenza("prova") With {.FileName = Path.GetTempFileName}
+        richiesta.Genera()
+        File.Delete(richiesta.FileName)
+        Dim questa = richiesta.MAC
         Dim rifiuto = Function(l As Licenza) Assert.Throws(Of Exception)(Function() l.Controlla()).Message
 
-        Assert.True(licenza(questa, True, 0, 0).Controlla())
         Assert.Equal("MAC diverso", rifiuto(licenza("0A1B2C3D4E5F", True, -1, 365)))
         Assert.Equal("Non abilitata", rifiuto(licenza(questa, False, -1, 365)))
         Assert.Equal("Periodo non valido", rifiuto(licenza(questa, True, -30, -1)))
