@@ -12,9 +12,7 @@ Public Class Licenza
     Public Property FileName As String
 
     Public Sub Genera()
-        ' The first interface with an address (under Mono interface 0 is the loopback, which has none).
-        Dim schede = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces
-        MAC = If(schede.FirstOrDefault(Function(n) n.GetPhysicalAddress.ToString <> ""), schede(0)).GetPhysicalAddress.ToString
+        MAC = MacQuestaMacchina()
         Abilita = False
         DataInizio = Date.Today.ToString("yyyyMMdd")
         DataFine = Date.Today.AddYears(1).ToString("yyyyMMdd")
@@ -50,12 +48,20 @@ Public Class Licenza
     End Sub
 
     Public Function Controlla() As Boolean
-        Dim schede = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces
-        If MAC <> If(schede.FirstOrDefault(Function(n) n.GetPhysicalAddress.ToString <> ""), schede(0)).GetPhysicalAddress.ToString Then Throw New Exception("MAC diverso")
+        If MAC <> MacQuestaMacchina() Then Throw New Exception("MAC diverso")
         If Abilita = False Then Throw New Exception("Non abilitata")
         Dim DataOggi As String = Date.Today.ToString("yyyyMMdd")
         If DataOggi < DataInizio Or DataOggi > DataFine Then Throw New Exception("Periodo non valido")
         Return True
+    End Function
+
+    ''' <summary>
+    ''' The first interface with an address, else interface 0 (under Mono interface 0 is the
+    ''' loopback, which has none).
+    ''' </summary>
+    Private Shared Function MacQuestaMacchina() As String
+        Dim schede = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces
+        Return If(schede.FirstOrDefault(Function(n) n.GetPhysicalAddress.ToString <> ""), schede(0)).GetPhysicalAddress.ToString
     End Function
 
     Public Sub ControllaData()
