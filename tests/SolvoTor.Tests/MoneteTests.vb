@@ -295,15 +295,14 @@ Public Class MoneteTests
     <Fact>
     Public Sub Eventi_ContatoreCheRiparteDa1()
         Using p As New Programma("fs")
-            Dim comando = Sub(s As String) File.AppendAllText(Path.Combine(p.Cartella, "COM3.in"), s & vbLf)
             ' 252 rejected coins, then five coins of channel 1: events 253, 254, 255, 1, 2
             Dim fase = 0, prima = 0, contatori As Integer() = Nothing, canale1 = ""
             Using u As New Utente(Of FormTestMonete)(
                 Function(f)
                     Dim righe = f.dgvMain.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells(0).Value)).ToList
                     Select Case fase
-                        Case 0 : comando("coin 9 252 0") : fase = 1
-                        Case 1 : If righe.LastOrDefault = 252 Then prima = righe.Count : comando("coin 1 5 300") : fase = 2
+                        Case 0 : p.Comando("coin 9 252 0") : fase = 1
+                        Case 1 : If righe.LastOrDefault = 252 Then prima = righe.Count : p.Comando("coin 1 5 300") : fase = 2
                         Case 2
                             If righe.Count < prima + 5 Then Return False
                             contatori = righe.Skip(prima).ToArray
@@ -325,8 +324,8 @@ Public Class MoneteTests
                 Function(f)
                     Dim righe = f.ListBox1.Items.Cast(Of String).ToList
                     Select Case fase
-                        Case 0 : If InLettura(f) Then comando("coin 9 252 0") : fase = 1
-                        Case 1 : If righe.Count > 0 AndAlso righe.Last.StartsWith("event counter=252") Then prima = righe.Count : comando("coin 1 5 300") : fase = 2
+                        Case 0 : If InLettura(f) Then p.Comando("coin 9 252 0") : fase = 1
+                        Case 1 : If righe.Count > 0 AndAlso righe.Last.StartsWith("event counter=252") Then prima = righe.Count : p.Comando("coin 1 5 300") : fase = 2
                         Case 2
                             If righe.Count < prima + 5 Then Return False
                             righeHw = righe.Skip(prima).ToArray

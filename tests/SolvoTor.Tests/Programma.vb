@@ -51,10 +51,17 @@ Public Class Programma
     End Sub
 
     ''' <summary>
+    ''' A line on the stand-in's input: "coin N [count [ms]]", "error N", "dump".
+    ''' </summary>
+    Public Sub Comando(ByVal riga As String)
+        File.AppendAllText(Path.Combine(Cartella, "COM3.in"), riga & vbLf)
+    End Sub
+
+    ''' <summary>
     ''' A coin inserted on channel n of the stand-in.
     ''' </summary>
     Public Sub InserisciMoneta(ByVal canale As Integer)
-        File.AppendAllText(Path.Combine(Cartella, "COM3.in"), "coin " & canale & vbLf)
+        Comando("coin " & canale)
     End Sub
 
     ''' <summary>
@@ -63,7 +70,7 @@ Public Class Programma
     Public Function StatoDispositivo() As String
         Dim registro = Path.Combine(Cartella, "COM3.log")
         Dim prima = File.ReadAllText(registro).Length
-        File.AppendAllText(Path.Combine(Cartella, "COM3.in"), "dump" & vbLf)
+        Comando("dump")
         Dim fine = Date.Now.AddSeconds(5)
         Do
             Threading.Thread.Sleep(100)
