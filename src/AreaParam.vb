@@ -477,7 +477,7 @@ Public Class AreaParam
          Else 'scrittura ARM 
             Me.ScriviParametri(1280, 2303)
             Me.ScriviParametri(2340, 2793)
-            Me.ScriviParametri(2819, 2818)
+            Me.ScriviParametri(2818, 2819)
             Me.ScriviParametri(2894, 2895)
          End If
       End If
