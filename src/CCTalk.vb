@@ -123,7 +123,15 @@ Public Class CCTalk
 
     Public Function SearchDevice(address As Byte, port As String, Optional check As Boolean = False) As Boolean
         PortName = port
-        Open()
+        If check Then
+            Try
+                Open()
+            Catch ex As CcTalkException
+                Return False
+            End Try
+        Else
+            Open()
+        End If
 
         ' This goes through CcTalkCommand.CcTalk, which must be this instance, or the poll is
         ' sent on another port.
@@ -195,6 +203,7 @@ Public Class CCTalk
         Dim stp As New Stopwatch
         Dim buff As Byte() = command.GetBuffer(Destination)
         Dim response As New List(Of Byte)
+        Dim lastEx As Exception = Nothing
 
         For k As Integer = 1 To command.Retry
             Try
@@ -240,9 +249,14 @@ Public Class CCTalk
                 ' after one listening window.
                 If command.IsAddressPoll Then Return response
             Catch er As Exception
+                lastEx = er
             End Try
         Next
             'COMMAND FAILED
+        If lastEx IsNot Nothing Then
+            _serialPort.Close()
+            Throw New CcTalkException(CcTalkError.SerialError, lastEx)
+        End If
         If response.Count > 0 Then
             _serialPort.Close()
             Throw New CcTalkException(CcTalkError.CommunicationError)
