@@ -160,6 +160,15 @@ Public Class CMyCCTalk
         Ex = BigHexToBigDec(HexE)
     End Sub
 
+    Private Function GeneraEsponenteCasuale(ByVal numByte As Integer) As BigInteger
+        Dim buf(numByte) As Byte
+        Using rng As New RNGCryptoServiceProvider()
+            rng.GetBytes(buf)
+        End Using
+        buf(numByte) = 0
+        Return New BigInteger(buf)
+    End Function
+
     Private Function BigHexToBigDec(ByVal MyHex As String) As BigInteger  ': Return BigDec
         Dim BigDec As BigInteger = 0
 
@@ -359,7 +368,7 @@ Public Class CMyCCTalk
                 Next dXX
 
             Catch e As Exception
-                DecryptedHexString = ""
+                Throw
 
             End Try
 
@@ -550,6 +559,7 @@ Public Class CMyCCTalk
             End If
 
             'here we will use A_Other as the other part's A value to use
+            Ex = GeneraEsponenteCasuale(HexE.Length \ 2)
             Dim A_Public As BigInteger = BigInteger.ModPow(G, Ex, P)
             HexAOther = BigDecToBigHex(A_Public)
             Dim MsgInviaScambioChiavi As New tCCTalkMsg
@@ -1835,6 +1845,8 @@ Public Class CMyCCTalk
 
             If TxCommand(msg, msgRx, res) = False Then
                 log.Err("Tx_CCTalk_Master_Inhibit_Status: res=" & res.ToString)
+            Else
+                Return True
             End If
 
         Catch ex As Exception
