@@ -7,16 +7,18 @@ Public Class CMyCrono
     Dim dtmStop As Date
     Dim save_timeout_msec As Long
     Dim flag_partito As Boolean
+    Dim flag_fermato As Boolean
     Public Sub Parti()
         dtmStart = DateTime.Now
-        ' Stop equal to start means the watch is running, so LeggiTempo measures up to now until
-        ' Fine is called.
+        ' Until Fine is called the watch is running, so LeggiTempo measures up to now.
         dtmStop = dtmStart
+        flag_fermato = False
         flag_partito = True
     End Sub
 
     Public Sub Fine()
         dtmStop = DateTime.Now
+        flag_fermato = True
     End Sub
 
     Public Sub SetTimeoutSec(ByVal secondi As Long)
@@ -69,7 +71,7 @@ Public Class CMyCrono
         On Error Resume Next
 
         Dim dtm_end As Date
-        If dtmStop > dtmStart Then
+        If flag_fermato Then
             dtm_end = dtmStop
         Else
             dtm_end = DateTime.Now
