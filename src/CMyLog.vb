@@ -188,7 +188,7 @@ Public Class CMyLog
             If num_del > 0 Then Dbg("Delete_Old_Files", num_del.ToString)
 
         Catch ex As Exception
-            Msg("Delete_Old_Files", ex.ToString)
+            LastLogErrMsg = "ERROR: Delete_Old_Files: " & ex.ToString
         End Try
     End Sub
 
