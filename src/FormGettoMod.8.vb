@@ -93,7 +93,7 @@ Partial Public Class FormGettoMod
 
         ' Reached when no device answered or none of them was identified.
         log.Err("Cerca sul BUS; Errore Address Poll")
-        Errore = NUMERO_LIVELLI_BONUS
+        Errore = 8
         Return False
 
     End Function
