@@ -13,6 +13,7 @@ Public Class FormGettoModCancella
     Public Function ScegliCanali(ByRef flag_canali() As Boolean, ByRef _bottone_premuto As MsgBoxResult) As Boolean
         Try
             _bottone_premuto = MsgBoxResult.Cancel
+            bottone_premuto = MsgBoxResult.Cancel
             Me.ShowDialog()
             ' Arrays are references, so the caller shares the form's array; the next Load clears
             ' it.
