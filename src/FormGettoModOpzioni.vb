@@ -182,7 +182,7 @@ Public Class FormGettoModOpzioni
 
     Private Sub CheckBoxEnBackup_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxEnBackup.CheckedChanged
         CheckBoxBackupEliminaOldFiles.Enabled = CheckBoxEnBackup.Checked
-        NumericUpDownGiorni.Enabled = CheckBoxEnBackup.Checked
+        NumericUpDownGiorni.Enabled = CheckBoxEnBackup.Checked AndAlso CheckBoxBackupEliminaOldFiles.Checked
     End Sub
 
     Private Sub ComboBoxCom_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxCom.SelectedIndexChanged
