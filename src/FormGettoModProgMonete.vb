@@ -702,7 +702,7 @@ Public Class FormGettoModProgMonete
                                     am = STATI_AUTOMA_PROGR_MONETE.SCRIVI_FLASH
                                     Exit Sub
                                 Case Windows.Forms.DialogResult.No
-                                    am = STATI_AUTOMA_PROGR_MONETE.INIZIO_CANALE
+                                    am = If(_azione = AzioneProgMonete.Esci, STATI_AUTOMA_PROGR_MONETE.NEXT_CANALE, STATI_AUTOMA_PROGR_MONETE.INIZIO_CANALE)
                                     Exit Sub
                                 Case Else
                             End Select
@@ -743,7 +743,7 @@ Public Class FormGettoModProgMonete
                     ' non-zero.
                     flagNecessariaConfirmFlash = True
                     ScriviMoneta(risultato)
-                    am = STATI_AUTOMA_PROGR_MONETE.NEXT_CANALE
+                    am = If(_azione = AzioneProgMonete.LeggiCanale, STATI_AUTOMA_PROGR_MONETE.INIZIO_CANALE, STATI_AUTOMA_PROGR_MONETE.NEXT_CANALE)
                 Catch ex As Eccezione
                     Moneta.Restore()
                     am = STATI_AUTOMA_PROGR_MONETE.FINE_ERRORE
@@ -841,7 +841,7 @@ Public Class FormGettoModProgMonete
         dgvLetture.Rows.RemoveAt(indice)
 
         ' Rows after the removed one are renumbered so column 0 stays 1-based and consecutive.
-        For i = indice To dgvLetture.RowCount
+        For i = indice To dgvLetture.RowCount - 1
             dgvLetture.Rows(i).Cells(0).Value = i + 1
         Next
 
@@ -1004,6 +1004,7 @@ Public Class FormGettoModProgMonete
     End Sub
 
     Private Sub FormGettoModProgMonete_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        Timer1.Enabled = False
     End Sub
 
     ''' <summary>
