@@ -78,13 +78,14 @@ Public Class FormLingua
             log.Ex("ButtonOk_Click", ex)
         End Try
 
-        ' Only ITA and ENG are written; any other value keeps the previous setting but still
-        ' returns OK.
+        ' ITA and ENG are written explicitly; any other value is written as its LINGUE name.
         Select Case selected_lingua
             Case LINGUE.ITA
                 My.Settings.Lingua = "ITA"
             Case LINGUE.ENG
                 My.Settings.Lingua = "ENG"
+            Case Else
+                My.Settings.Lingua = CType(selected_lingua, LINGUE).ToString()
         End Select
 
         ' Persists the user setting so the chosen language survives a restart.
