@@ -215,6 +215,7 @@ Public Class FormTestMonete
                 If count = 0 And counter_s > 0 Then
                     eventi.Add(New Evento With {.Counter = count, .Tipo = TipoEvento.Reset})
                     counter_s = count
+                    ImpostaTabella()
                     Exit Select
                 End If
 
