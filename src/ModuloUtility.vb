@@ -390,7 +390,7 @@ Module ModuloUtility
         Return ReturnDate
     End Function
 
-    Public Function Verifica_Istanza_Singola_(ByVal codice_ritorno_funzione As CODICI_RESULT_COLLAUDO) As Boolean
+    Public Function Verifica_Istanza_Singola_(ByRef codice_ritorno_funzione As CODICI_RESULT_COLLAUDO) As Boolean
 
         Try
 
@@ -596,6 +596,7 @@ Module ModuloUtility
             ' it matches. A failing Kill is ignored.
             If (P.ProcessName.ToString.ToUpper) Like (Name.ToUpper) Then
 
+                Try
                 sList = ""
                 sList += vbCrLf
                 sList += vbCrLf & "Nome processo: " & P.ProcessName.ToString
@@ -647,6 +648,8 @@ Module ModuloUtility
                 sList += vbCrLf & "  Tempo di esecuzione su OS: {0}" & P.PrivilegedProcessorTime.ToString
                 sList += vbCrLf & "  Tempo di esecuzione user: {0}" & P.UserProcessorTime.ToString
                 sList += vbCrLf & "  Tempo di esecuzione totale: {0}" & P.TotalProcessorTime.ToString
+                Catch ex As Exception
+                End Try
 
                 Try
                     P.Kill()
@@ -1117,7 +1120,7 @@ Module ModuloUtility
 
                 ' With indexFrom 0 this writes the most significant byte first: 0x1234 over two
                 ' bytes gives {&H12, &H34}.
-                buffer(nByteLen - 1 - i) = numero And &HFF
+                buffer(indexFrom + (indexFrom + nByteLen - 1 - i)) = numero And &HFF
 
             End If
 
