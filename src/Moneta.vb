@@ -58,7 +58,13 @@ Public Class Moneta
 
     Sub Restore()
         'metodo usato, ad esempio, quando occorre ripristinare la moneta come era quando letta dalla gettoniera
-        Me.LeggiVariabili(_buffer)
+        If _buffer Is Nothing Then
+            Me.Reset()
+        ElseIf _device.ARM Then
+            Me.LeggiVariabili_ARM(_buffer)
+        Else
+            Me.LeggiVariabili(_buffer)
+        End If
     End Sub
 
     Sub LeggiVariabili(buffer As Byte())
