@@ -150,6 +150,9 @@ Public Class PulseIOControl
         If io.ActivateType = 5 And io.OutputType = 9 Then
             numTimeOn.Maximum = 10000
             numTimeOff.Maximum = 10000
+        Else
+            numTimeOn.Maximum = 1275
+            numTimeOff.Maximum = 1275
         End If
 
         numValore.Visible = currentType.AbilitaValore
