@@ -109,9 +109,9 @@ Public Class RangeControl
             Return _valore
         End Get
         Set(ByVal value As Integer)
-            _valore = value
             If value < _limMin Then value = _limMin
             If value > _limMax Then value = _limMax
+            _valore = value
             If _zoom Then ImpostaZoom()
 
             Dim diff As Integer = min_range * -1
@@ -186,13 +186,13 @@ Public Class RangeControl
             Try
                 crsMax.Left = CInt(((_parametro.Max + diff) * 512) / nrr)
             Catch ex As Exception
-                log.Err($" crsMax.Left = {_parametro.Min};{diff};{nrr}")
+                log.Err($" crsMax.Left = {_parametro.Max};{diff};{nrr}")
             End Try
 
             Try
                 crsCoin.Left = CInt(((_valore + diff) * 512) / nrr)
             Catch ex As Exception
-                log.Err($" crsCoin.Left = {_parametro.Min};{diff};{nrr}")
+                log.Err($" crsCoin.Left = {_valore};{diff};{nrr}")
             End Try
 
         End If
