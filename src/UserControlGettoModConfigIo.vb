@@ -326,6 +326,7 @@ Public Class UserControlGettoModConfigIo
         Next
 
         ComboBoxWarning.SelectedIndex = 0
+        flagDisableSelectedIndexChanged = False
     End Sub
 
     Private Function Traduci_Testo_Combo_config_io(iElenco As Integer) As String
