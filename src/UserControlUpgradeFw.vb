@@ -1196,6 +1196,7 @@ Public Class UserControlUpgradeFw
                     flag_req_stop = False
 
                     flag_running = True
+                    retry_automa = 0
 
                     stato_automa_upg_tunnel = STATI_AUTOMA_UPG_TUNNEL.LOAD_FILE
 
