@@ -54,7 +54,7 @@ Module Utility
         For i As Integer = 0 To numBytes - 1
             Dim mask As Integer = &HFF << shift
             Dim ris As Integer = valore And mask
-            result.Add(ris >> shift)
+            result.Add(CByte((ris >> shift) And &HFF))
             shift -= 8
         Next
         Return result
