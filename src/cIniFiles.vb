@@ -238,9 +238,10 @@ nDefault As Integer, ByVal lpFileName As String) As Integer
             ' Only lines whose first character is ";" count as comments. Indented ones are parsed.
             If str(i).StartsWith(";") Then Continue For
             If first_row < 0 Then
-                ' The section is matched case-insensitively by containment, so "Com" also matches
-                ' "[Comm1]". Wildcard characters of Like in Section act as patterns.
-                If str(i).ToLower.Trim Like "[[]*" & Section.ToLower & "*[]]" Then
+                ' The section is matched case-insensitively on its whole name, so "Com" does not
+                ' match "[Comm1]".
+                Dim hdr As String = str(i).Trim
+                If hdr.StartsWith("[") AndAlso hdr.EndsWith("]") AndAlso String.Compare(hdr.Substring(1, hdr.Length - 2).Trim, Section.Trim, True) = 0 Then
                     first_row = i
                 End If
             Else
