@@ -71,6 +71,7 @@ Public Class MoneteTests
             p.Risposta = DialogResult.Yes
             Dim inserite = 0, salvata = False, valori As Integer() = Nothing
             Dim letture As Integer()() = Nothing, calcolati As Parametro() = Nothing, aMano = {0, 0}
+            Dim altre = 0, sceltaB = False, calcolatiC As Parametro() = Nothing
             Using u As New Utente(Of FormGettoModProgMonete)(
                 Function(f)
                     If Not InLettura(f) Then Return False
@@ -84,6 +85,16 @@ Public Class MoneteTests
                                 f.ButtonSalva.PerformClick() : salvata = True
                             End If
                         Case 1
+                            If sceltaB Then
+                                ' coin B again, picked by hand: 15 coins read, then the user leaves
+                                ' without saving them and the window closes
+                                If f.dgvLetture.Rows.Count <> altre Then Return False
+                                If altre < 15 Then p.InserisciMoneta(2) : altre += 1 : Return False
+                                If Not f.ButtonSalva.Enabled Then Return False
+                                p.Risposta = DialogResult.No
+                                f.ButtonChiudi.PerformClick()
+                                Return True
+                            End If
                             ' coin B, manual: a coin of channel 2 shown, the first range moved by hand
                             If valori Is Nothing Then
                                 f.rdoManuale.Checked = True
@@ -97,9 +108,16 @@ Public Class MoneteTests
                                 f.ButtonSalva.PerformClick()
                             End If
                         Case 2
-                            ' coin C: the user leaves; the coins written are committed
-                            f.ButtonChiudi.PerformClick()
-                            Return True
+                            ' coin C, automatic again: 15 coins of channel 3, then the user picks
+                            ' coin B by hand and saves C
+                            f.rdoAuto.Checked = True
+                            If sceltaB OrElse f.dgvLetture.Rows.Count <> altre Then Return False
+                            If altre < 15 Then p.InserisciMoneta(3) : altre += 1 : Return False
+                            If Not f.ButtonSalva.Enabled Then Return False
+                            calcolatiC = f.Parametri.Clone
+                            altre = 0 : sceltaB = True
+                            f.ComboBoxListCoins.SelectedIndex = 1
+                            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ComboBoxListCoins, {EventArgs.Empty})
                     End Select
                     Return False
                 End Function)
@@ -108,7 +126,8 @@ Public Class MoneteTests
                 Assert.EndsWith(": OK", esito)
             End Using
 
-            ' the ranges cover the readings; a new read brings back what was written
+            ' the ranges cover the readings; a new read brings back what was written, and B's second
+            ' readings were not saved
             For i = 0 To 12
                 Assert.All(letture, Sub(l) Assert.InRange(l(i), calcolati(i).Min, calcolati(i).Max))
             Next
@@ -116,6 +135,7 @@ Public Class MoneteTests
             Dim monete = p.Form.Gettoniera.AreaP.Monete
             Assert.Equal(calcolati, monete(0).Parametri)
             Assert.Equal(aMano, {monete(1).Parametri(0).Min, monete(1).Parametri(0).Max})
+            Assert.Equal(calcolatiC, monete(2).Parametri)
         End Using
     End Sub
 
