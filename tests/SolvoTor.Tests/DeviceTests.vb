@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Jobs 2 (find the device) and 3 (read from the device), from the main window's buttons against
+''' Finding the device and reading from it, from the main window's buttons against
 ''' the stand-in.
 ''' </summary>
 Public Class DeviceTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 21 (display languages) from the Display tab of the stand-in's board with a display (arm).
+''' The display languages, from the Display tab of the stand-in's board with a display (arm).
 ''' </summary>
 Public Class DisplayTests
 

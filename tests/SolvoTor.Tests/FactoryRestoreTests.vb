@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Job 13 (factory restore, Tools menu) against the stand-in, and the sequence it rests on.
+''' The factory restore (Tools menu) against the stand-in, and the sequence it rests on.
 ''' </summary>
 Public Class FactoryRestoreTests
 

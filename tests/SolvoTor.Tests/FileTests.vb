@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' Jobs 5 (save to file), 6 (open file) and 7 (restore a backup) from the main window, and the
+''' Saving to a file, opening a file and restoring a backup from the main window, and the
 ''' checks a programming file must pass before it is loaded.
 ''' </summary>
 Public Class FileTests

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Job 18 (licence menu: Genera file, Abilita, Importa) and the licence rules (dates, MAC). The
+''' The licence menu (Genera file, Abilita, Importa) and the licence rules (dates, MAC). The
 ''' licence lives in the test's own folder only: PATH_LICENZA is pointed there and put back.
 ''' </summary>
 Public Class LicenzaTests

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Jobs 15 (language), 16 (settings) and 17 (about), from the main window's menus, and the
+''' The language, settings and about menus of the main window, and the
 ''' translation rules they rest on.
 ''' </summary>
 Public Class MenuTests

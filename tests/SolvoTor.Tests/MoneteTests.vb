@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' Jobs 8 (program coins), 9 (test coins) and 10 (test hardware), from the main window's buttons
+''' Programming coins, testing coins and testing the hardware, from the main window's buttons
 ''' against the stand-in with coins inserted on its input; then the rules they rest on: ranges per
 ''' tolerance, new versus widened ranges, the event counter that wraps from 255 to 1.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Jobs 19 (mode ccTalk / pulse) and 20 (IO presets, display, bonus, switch options) on the
+''' The mode (ccTalk / pulse) and the IO presets, display, bonus and switch options on the
 ''' stand-in's AL55 (profile 55, which starts in pulse mode), and the bonus table rules.
 ''' </summary>
 Public Class OpzioniTests

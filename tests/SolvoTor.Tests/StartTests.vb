@@ -5,7 +5,7 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Job 1 (start): Config.ini read with its defaults and written back, through cIniFiles.
+''' The start: Config.ini read with its defaults and written back, through cIniFiles.
 ''' </summary>
 Public Class StartTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 14 (reset statistics, from the statistics tab) against the stand-in.
+''' Resetting the statistics, from the statistics tab, against the stand-in.
 ''' </summary>
 Public Class StatisticsTests
 

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Jobs 11 (firmware upgrade) and 12 (sorter firmware upgrade) against the stand-in, and the
+''' The firmware upgrade and the sorter firmware upgrade against the stand-in, and the
 ''' rules they rest on: the monitor's reply codes and retries, the Intel HEX records sent through
 ''' the tunnel. The licence check stays in force: no licence file exists, the button's action is
 ''' refused once, and the firmware upgrade is tried from behind the check, from its upgrade call.

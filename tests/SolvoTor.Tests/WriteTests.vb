@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Job 4 (write to the device) from the main window against the stand-in, and the IO rules of
+''' Writing to the device from the main window against the stand-in, and the IO rules of
 ''' ControlloVariabili that decide whether anything is written.
 ''' </summary>
 Public Class WriteTests
