@@ -597,48 +597,48 @@ Module ModuloUtility
             If (P.ProcessName.ToString.ToUpper) Like (Name.ToUpper) Then
 
                 Try
-                sList = ""
-                sList += vbCrLf
-                sList += vbCrLf & "Nome processo: " & P.ProcessName.ToString
-                sList += vbCrLf & "  Handle: {0:X8}" & P.Handle.ToString
-                sList += vbCrLf & "  Handles usati: {0}" & P.HandleCount.ToString
-                sList += vbCrLf & "  Id: {0}" & P.Id.ToString
-                sList += vbCrLf & "  Nome macchina: {0}" & P.MachineName.ToString
-                sList += vbCrLf & "   Moduli:"
+                    sList = ""
+                    sList += vbCrLf
+                    sList += vbCrLf & "Nome processo: " & P.ProcessName.ToString
+                    sList += vbCrLf & "  Handle: {0:X8}" & P.Handle.ToString
+                    sList += vbCrLf & "  Handles usati: {0}" & P.HandleCount.ToString
+                    sList += vbCrLf & "  Id: {0}" & P.Id.ToString
+                    sList += vbCrLf & "  Nome macchina: {0}" & P.MachineName.ToString
+                    sList += vbCrLf & "   Moduli:"
 
-                Try
+                    Try
 
-                    For Each Module1 As System.Diagnostics.ProcessModule In P.Modules
+                        For Each Module1 As System.Diagnostics.ProcessModule In P.Modules
 
-                        sList += vbCrLf & "    Nome modulo: {0}" & Module1.ModuleName.ToString
-                        sList += vbCrLf & "    Handle: {0:X8}" & Module1.BaseAddress.ToString
-                        sList += vbCrLf & "    Handle del metodo principale: {0:X8}" & Module1.EntryPointAddress.ToString
-                        sList += vbCrLf & "    Memoria occupata: {0:N0} bytes" & Module1.ModuleMemorySize.ToString
-                        sList += vbCrLf & "    Informazioni versione del programma:"
-                        sList += vbCrLf & "      Nome file: {0}" & Module1.FileVersionInfo.FileName.ToString
-                        sList += vbCrLf & "      Versione file: {0}" & Module1.FileVersionInfo.FileVersion.ToString
-                        sList += vbCrLf & "      Descrizione file: {0}" & Module1.FileVersionInfo.FileDescription.ToString
-                        sList += vbCrLf & "      Versione prodotto: {0}" & Module1.FileVersionInfo.ProductVersion.ToString
+                            sList += vbCrLf & "    Nome modulo: {0}" & Module1.ModuleName.ToString
+                            sList += vbCrLf & "    Handle: {0:X8}" & Module1.BaseAddress.ToString
+                            sList += vbCrLf & "    Handle del metodo principale: {0:X8}" & Module1.EntryPointAddress.ToString
+                            sList += vbCrLf & "    Memoria occupata: {0:N0} bytes" & Module1.ModuleMemorySize.ToString
+                            sList += vbCrLf & "    Informazioni versione del programma:"
+                            sList += vbCrLf & "      Nome file: {0}" & Module1.FileVersionInfo.FileName.ToString
+                            sList += vbCrLf & "      Versione file: {0}" & Module1.FileVersionInfo.FileVersion.ToString
+                            sList += vbCrLf & "      Descrizione file: {0}" & Module1.FileVersionInfo.FileDescription.ToString
+                            sList += vbCrLf & "      Versione prodotto: {0}" & Module1.FileVersionInfo.ProductVersion.ToString
 
-                        Dim sCaratteristiche As String = "Nessuna"
-                        If Module1.FileVersionInfo.IsDebug Then
-                            sCaratteristiche = "Debug"
-                        ElseIf Module1.FileVersionInfo.IsPatched Then
-                            sCaratteristiche = "Patch"
-                        ElseIf Module1.FileVersionInfo.IsPreRelease Then
-                            sCaratteristiche = "Beta"
-                        ElseIf Module1.FileVersionInfo.IsPrivateBuild Then
-                            sCaratteristiche = "Release privata"
-                        ElseIf Module1.FileVersionInfo.IsSpecialBuild Then
-                            sCaratteristiche = "Release speciale"
-                        End If
-                        sList += vbCrLf & "      Caratteristiche: {0}" & sCaratteristiche
-                        sList += vbCrLf & "      Copyright: {0}" & Module1.FileVersionInfo.LegalCopyright.ToString
-                        sList += vbCrLf & "      Trademark: {0}" & Module1.FileVersionInfo.LegalTrademarks.ToString
-                        sList += vbCrLf & "      Commenti: {0}" & Module1.FileVersionInfo.Comments.ToString
-                        sList += vbCrLf & "      Nome compagnia: {0}" & Module1.FileVersionInfo.CompanyName.ToString
+                            Dim sCaratteristiche As String = "Nessuna"
+                            If Module1.FileVersionInfo.IsDebug Then
+                                sCaratteristiche = "Debug"
+                            ElseIf Module1.FileVersionInfo.IsPatched Then
+                                sCaratteristiche = "Patch"
+                            ElseIf Module1.FileVersionInfo.IsPreRelease Then
+                                sCaratteristiche = "Beta"
+                            ElseIf Module1.FileVersionInfo.IsPrivateBuild Then
+                                sCaratteristiche = "Release privata"
+                            ElseIf Module1.FileVersionInfo.IsSpecialBuild Then
+                                sCaratteristiche = "Release speciale"
+                            End If
+                            sList += vbCrLf & "      Caratteristiche: {0}" & sCaratteristiche
+                            sList += vbCrLf & "      Copyright: {0}" & Module1.FileVersionInfo.LegalCopyright.ToString
+                            sList += vbCrLf & "      Trademark: {0}" & Module1.FileVersionInfo.LegalTrademarks.ToString
+                            sList += vbCrLf & "      Commenti: {0}" & Module1.FileVersionInfo.Comments.ToString
+                            sList += vbCrLf & "      Nome compagnia: {0}" & Module1.FileVersionInfo.CompanyName.ToString
 
-                    Next
+                        Next
 
                 Catch ex As Exception
                 End Try
