@@ -123,15 +123,11 @@ Public Class CCTalk
 
     Public Function SearchDevice(address As Byte, port As String, Optional check As Boolean = False) As Boolean
         PortName = port
-        If check Then
-            Try
-                Open()
-            Catch ex As CcTalkException
-                Return False
-            End Try
-        Else
+        Try
             Open()
-        End If
+        Catch ex As CcTalkException When check
+            Return False
+        End Try
 
         ' This goes through CcTalkCommand.CcTalk, which must be this instance, or the poll is
         ' sent on another port.
