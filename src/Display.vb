@@ -44,11 +44,12 @@ Public Class Display
     End Sub
 
     ''' <summary>
-    ''' Copies each language's texts so edits do not touch the source.
+    ''' Copies each language's texts so edits do not touch the source, and the current language.
     ''' </summary>
     Sub New(display As Display)
         _Device = display.Device
         _Length = display.Length
+        CurrentIndex = display.CurrentIndex
         _SwVersion = display.SwVersion
         _FwVersion = display.FwVersion
         _DisplayMask = display.DisplayMask
@@ -58,6 +59,8 @@ Public Class Display
             Me.Languages.Add(New DisplayLanguage(display.Languages(c)))
         Next
 
+        CurrentLanguage = Me.Languages.FirstOrDefault(Function(x) x.Index = CurrentIndex)
+        If CurrentLanguage Is Nothing Then CurrentLanguage = Me.Languages.Item(0)
     End Sub
 
     Public Sub AddLanguage()

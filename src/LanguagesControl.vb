@@ -26,8 +26,7 @@ Public Class LanguagesControl
     ''' Shows an editable copy of the display read from the device.
     ''' </summary>
     Public Sub SetControl(display As Display)
-        _display = New Display(display) With {.CurrentIndex = display.CurrentIndex}
-        _display.CurrentLanguage = If(_display.Languages.FirstOrDefault(Function(x) x.Index = display.CurrentIndex), _display.Languages(0))
+        _display = New Display(display)
         Aggiorna()
     End Sub
 
