@@ -239,8 +239,9 @@ Partial Public Class FormGettoMod
                                 Throw New Eccezione(CODICI_RESULT_COLLAUDO.ERR_GETTONIERA_NON_SERIALIZATA, "")
                             End If
 
-                            ' With auto backup on, a read always writes a fresh backup, and every
-                            ' other action writes one only when none exists yet for this serial.
+                            ' With auto backup on, a read always writes a fresh backup, and a write,
+                            ' coin programming or deletion writes one first only when none exists
+                            ' yet for this serial.
                             ' With it off, both flags keep the values that
                             ' Inizializza_Variabili_Info_Procedura gave them.
                             If prmConfig.flag_enable_auto_backup Then
@@ -258,14 +259,14 @@ Partial Public Class FormGettoMod
                                 Case AZIONI.LEGGI_DA_DISPOSITIVO
                                     Me.stato_automa = STATI_AUTOMA.LEGGI_DA_DISPOSITIVO
                                 Case AZIONI.PROGRAMMAZIONE_MONETE
-                                    Me.stato_automa = STATI_AUTOMA.PROGRAM_MONETE
+                                    Me.stato_automa = IIf(info_procedura.flagDevoCreareFileBackup, STATI_AUTOMA.LEGGI_DA_DISPOSITIVO, STATI_AUTOMA.PROGRAM_MONETE)
                                 Case AZIONI.SCRIVI_SU_DISPOSITIVO
-                                    Me.stato_automa = STATI_AUTOMA.SCRIVI_SU_DISPOSTIVO
+                                    Me.stato_automa = IIf(info_procedura.flagDevoCreareFileBackup, STATI_AUTOMA.LEGGI_DA_DISPOSITIVO, STATI_AUTOMA.SCRIVI_SU_DISPOSTIVO)
                                 Case AZIONI.CANCELLA
-                                    ' When a backup is due, a deletion passes through
-                                    ' LEGGI_DA_DISPOSITIVO first. That state then routes the
-                                    ' CANCELLA action on to the CANCELLA state, so the settings
-                                    ' are saved before they are erased.
+                                    ' When a backup is due, coin programming, a write and a
+                                    ' deletion pass through LEGGI_DA_DISPOSITIVO first. That state
+                                    ' then routes the action on to its own state, so the settings
+                                    ' are saved before they are overwritten or erased.
                                     Me.stato_automa = IIf(info_procedura.flagDevoCreareFileBackup, STATI_AUTOMA.LEGGI_DA_DISPOSITIVO, STATI_AUTOMA.CANCELLA)
                                 Case AZIONI.UPGRADE_FW
                                     Me.stato_automa = STATI_AUTOMA.UPGRADE_FW
@@ -473,10 +474,16 @@ Partial Public Class FormGettoMod
 
                 Case STATI_AUTOMA.LEGGI_DA_DISPOSITIVO
                     Dim cr As CODICI_RESULT_COLLAUDO = CODICI_RESULT_COLLAUDO.ERRORE
+                    ' Before a write or coin programming the device is read into a spare area that
+                    ' only the backup uses, so the form keeps the values the action is for.
+                    Dim areaForm As AreaParam = Me.Gettoniera.AreaP
 
                     Try
+                        If Me.azione_richiesta = AZIONI.SCRIVI_SU_DISPOSITIVO Or Me.azione_richiesta = AZIONI.PROGRAMMAZIONE_MONETE Then
+                            Me.Gettoniera.AreaP = New AreaParam(New CCTalk_Old(objGetto.objCCTalk), Me.Gettoniera)
+                        End If
                         Me.Gettoniera.LeggiParametri()
-                        Me.Form_ScriviVariabili()
+                        If Me.Gettoniera.AreaP Is areaForm Then Me.Form_ScriviVariabili()
                         ' The backup is written from the values just read and before the requested
                         ' action runs. If writing it fails, the action is not carried out.
                         If info_procedura.flagDevoCreareFileBackup Then
@@ -511,6 +518,8 @@ Partial Public Class FormGettoMod
                     Catch ex As Eccezione
                         Errore = ex.Errore
                         Me.stato_automa = STATI_AUTOMA.FINE_ERRORE
+                    Finally
+                        Me.Gettoniera.AreaP = areaForm
                     End Try
 
                     '-----------------------------------------------------------------
