@@ -148,12 +148,11 @@ Public Class MoneteTests
             Next
             ' With no backup for the serial, the device goes to one first, and the form still
             ' holds the coins it had.
-            Dim backup = Function() Directory.GetFiles(Path.Combine(Application.StartupPath, "BACKUP"), "backup_" & p.Form.Gettoniera.Seriale & "_*")
-            Array.ForEach(backup(), AddressOf File.Delete)
+            Array.ForEach(p.Backup(), AddressOf File.Delete)
             Dim esito = p.Premi(p.Form.ButtonProgramMonete, 30)
             Assert.EndsWith("(" & CInt(ModuleCodiciErrore.CODICI_RESULT_COLLAUDO.GETTONIERA_NON_PROGRAMMATA) & ")", esito)
             Assert.Contains(p.Messaggi, Function(m) m.Contains(esito))
-            Assert.Single(backup())
+            Assert.Single(p.Backup())
         End Using
     End Sub
 

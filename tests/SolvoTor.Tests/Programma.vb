@@ -65,6 +65,15 @@ Public Class Programma
     End Sub
 
     ''' <summary>
+    ''' The backup files of the connected unit's serial, as the program's EsisteFileBackup lists them.
+    ''' </summary>
+    Public Function Backup() As String()
+        Dim lista As String() = {}
+        Form.EsisteFileBackup(Form.Gettoniera.Seriale, lista)
+        Return lista
+    End Function
+
+    ''' <summary>
     ''' The stand-in's state as it reports it ("dump" on its input).
     ''' </summary>
     Public Function StatoDispositivo() As String

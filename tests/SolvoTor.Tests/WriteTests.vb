@@ -35,14 +35,12 @@ Public Class WriteTests
 
             ' Channels, with no backup for the serial: the device as it is goes to a backup first,
             ' then the new value is on the device at the next read, the ranges unchanged.
-            Dim cartella = Path.Combine(Application.StartupPath, "BACKUP")
-            Dim backup = Function() Directory.GetFiles(cartella, "backup_" & p.Form.Gettoniera.Seriale & "_*")
             Dim area = Function(f As String) File.ReadAllText(f).Split({"[AREA_PARAM]"}, StringSplitOptions.None)(1)
-            Dim letta = area(backup().OrderBy(Function(f) File.GetLastWriteTime(f)).Last)
-            Array.ForEach(backup(), AddressOf File.Delete)
+            Dim letta = area(p.Backup().OrderBy(Function(f) File.GetLastWriteTime(f)).Last)
+            Array.ForEach(p.Backup(), AddressOf File.Delete)
             moneta.numValore.Value = 20
             Assert.EndsWith(": OK", p.ScriviParte(0))
-            Assert.Equal(letta, area(backup().Single))
+            Assert.Equal(letta, area(p.Backup().Single))
             p.Premi(p.Form.ButtonLeggiDaDevice)
             Assert.Equal(20, p.Form.Gettoniera.AreaP.Monete(0).Valore)
             Assert.Equal(range, p.Form.Gettoniera.AreaP.Monete(0).Parametri(0))
